@@ -61,6 +61,44 @@ Friend Enum Enu_SectionShape
     Sigma
     SectionZ
     CheminContour
+    ' Noms anglais (Frm_Main.8.vb) et Shape* (Frm_Main.13.vb) des mêmes formes
+    Chemin = FichierContour
+    Rectangle_full = RectanglePlein
+    Circle_full = RondPlein
+    Rectangle_cornerRounded = RectangleCreuxArrondi
+    Circle_hole = RondCreux
+    I_Bisymmetric = I_Bisymétrique
+    I_Monosymmetric = I_Monosymétrique
+    I_BisymmetricReinforce = I_BisymétriqueAvecRenfort
+    Equal_angle = CornièreAilesEgales
+    Unequal_angle = CornièreAilesInégales
+    T_Symmetric = Té_Symétrique
+    C_Symmetric = C_SymétriqueParallèle
+    Z = C_SymétriqueIncliné
+    I_BisymmetricWithAdditionalFlange = I_BisymétriqueAvecSemelleAdditionnelle
+    II_Bisymmetric = II_Bisymétrique
+    U_Monosymmetric = II_Monosymétrique
+    ZH = SectionZ
+    II_BisymmetricWithAdditionalFlange = CheminContour
+    ShapeUnknowed = FichierContour
+    ShapeRectangle = RectanglePlein
+    ShapeSolidRound = RondPlein
+    ShapeRoundedBox = RectangleCreuxArrondi
+    ShapeHollowRound = RondCreux
+    ShapeIBeam = I_Bisymétrique
+    ShapeChannel = I_Monosymétrique
+    ShapeIBeamWithStiffeners = I_BisymétriqueAvecRenfort
+    ShapeAngles = CornièreAilesEgales
+    ShapeUnequalAngles = CornièreAilesInégales
+    ShapeT = Té_Symétrique
+    ShapeCBeamEqualFlanges = C_SymétriqueParallèle
+    ShapeCBeamSlopingFlanges = C_SymétriqueIncliné
+    ShapeLBeam = I_BisymétriqueAvecSemelleAdditionnelle
+    ShapeSym2BoxGird = II_Bisymétrique
+    ShapeMonoSym2BoxGird = II_Monosymétrique
+    ShapeSolidArbitrary = PolygonePlein
+    ShapeHollowArbitrary = PolygoneCreux
+    ShapeRoadPath = CheminContour
 End Enum
 
 Friend Enum Enu_TextLocation
@@ -357,6 +395,9 @@ Public Enum enu_UnitTypes
     Length
     AngleDeg
     None
+    leng = Length
+    ang = AngleDeg
+    coef = None
 End Enum
 
 Public Structure STR_AXESANDPOINTS

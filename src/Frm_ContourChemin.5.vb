@@ -422,7 +422,7 @@ Partial Public Class Frm_ContourChemin
             Case 6
                 chemin_contour.name = ""
                 Sauvegarder_Chemin()
-                Frm_Main.Grid_Sections.Rows(0).Cells(STARTINDEXSECTION).Selected = True
+                Frm_Main.Grid_Sections.CurrentCell = Frm_Main.Grid_Sections.Rows(0).Cells(STARTINDEXSECTION)
                 Me.Hide()
                 Frm_Main.Show()
             Case 7
@@ -441,7 +441,7 @@ Partial Public Class Frm_ContourChemin
         Frm_Main.Show()
         Select Case rep
             Case MsgBoxResult.Ok
-                Frm_Main.Grid_Sections.Rows(0).Cells(STARTINDEXSECTION).Selected = True
+                Frm_Main.Grid_Sections.CurrentCell = Frm_Main.Grid_Sections.Rows(0).Cells(STARTINDEXSECTION)
             Case Else
                 e.Cancel = True
         End Select

@@ -34,7 +34,7 @@ Partial Public Class Frm_ContourChemin
     Private chemin_drawing As SectionProperties.STR_CONTOUR
     Private flechedirection As STR_COTATION
     Private repereYOZ As STR_FIXREPERE
-    Private cheminname As String = ""
+    Private _contourchemfilename As String = ""
     Private chemin As STR_CHEMIN
 
     Private chemin_lignemoyenne As SectionProperties.STR_CONTOUR

@@ -39,7 +39,7 @@ Partial Public Class Frm_Main
         ' A fresh structure is created so that no labels from the previous section carry over into
         ' the new one.
         cotation = New STR_COTATION
-        SectionProperties.Mod_SectionsParametrees.SectionPolygonePleinOuCreux_Poly(xo, yo, n, p, re, t, cptpoint, contour, CotationType, cotation, valuecoefdim)
+        Mod_SectionsParametrees.SectionPolygonePleinOuCreux_Poly(xo, yo, n, p, re, t, cptpoint, contour, CotationType, cotation, valuecoefdim)
         '-------------------------------------------------------------
         '-------------------------------------------------------------
         'écriture de la cotation
@@ -115,7 +115,7 @@ Partial Public Class Frm_Main
         'Chargement du contour
         Dim xo As Single = 0 : Dim yo As Single = 0
         cotation = New STR_COTATION
-        SectionProperties.Mod_SectionsParametrees.SectionSigma_Poly(xo, yo, c, t, a, e, f, h, rea, ria, re, d, beta, cptpoint, contour, CotationType, cotation, valuecoefdim)
+        Mod_SectionsParametrees.SectionSigma_Poly(xo, yo, c, t, a, e, f, h, rea, ria, re, d, beta, cptpoint, contour, CotationType, cotation, valuecoefdim)
         '-------------------------------------------------------------
         '-------------------------------------------------------------
         'écriture de la cotation
@@ -207,7 +207,7 @@ Partial Public Class Frm_Main
         'Chargement du contour
         Dim xo As Single = 0 : Dim yo As Single = 0
         cotation = New STR_COTATION
-        SectionProperties.Mod_SectionsParametrees.SectionZ_Poly(xo, yo, h, b1, b2, c1, c2, beta, t, res, cptpoint, contour, CotationType, cotation, valuecoefdim)
+        Mod_SectionsParametrees.SectionZ_Poly(xo, yo, h, b1, b2, c1, c2, beta, t, res, cptpoint, contour, CotationType, cotation, valuecoefdim)
         '-------------------------------------------------------------
         '-------------------------------------------------------------
         'écriture de la cotation

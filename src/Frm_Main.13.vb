@@ -24,7 +24,7 @@ Partial Public Class Frm_Main
         If Grid_Sections.Rows(0).Cells(0).Selected = True Then
             Load_SectionContourFromFile(False)
         Else
-            Grid_Sections.Rows(0).Cells(0).Selected = True
+            Grid_Sections.CurrentCell = Grid_Sections.Rows(0).Cells(0)
         End If
     End Sub
 
@@ -65,7 +65,7 @@ erreur:
     Private Sub Menu_ImportGEO_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Menu_ImportGEO.Click
         Load_SectionContourFromFileGEO()
         ' The first cell is selected after import, as Menu_OpenContour expects.
-        Grid_Sections.Rows(0).Cells(0).Selected = True
+        Grid_Sections.CurrentCell = Grid_Sections.Rows(0).Cells(0)
     End Sub
 
     Private Sub Menu_ExportGEO_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Menu_ExportGEO.Click

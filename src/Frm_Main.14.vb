@@ -158,7 +158,7 @@ Err:
         ' If the selection becomes empty, the previous column is reselected so SelectedCells(0)
         ' below always has a cell.
         If Grid_Sections.SelectedCells.Count = 0 Then
-            Grid_Sections.Item(previousindex, 0).Selected = True
+            Grid_Sections.CurrentCell = Grid_Sections.Item(previousindex, 0)
         End If
 
         Btn_CalculateProperties.Enabled = True
@@ -174,7 +174,7 @@ Err:
             If reponse = MsgBoxResult.Cancel Then
                 jumpbuild = True
                 Grid_Sections.Item(index, 0).Selected = False
-                Grid_Sections.Item(previousindex, 0).Selected = True
+                Grid_Sections.CurrentCell = Grid_Sections.Item(previousindex, 0)
                 jumpbuild = False
                 Exit Sub
             Else
@@ -186,7 +186,7 @@ Err:
             If reponse = MsgBoxResult.Cancel Then
                 jumpbuild = True
                 Grid_Sections.Item(index, 0).Selected = False
-                Grid_Sections.Item(previousindex, 0).Selected = True
+                Grid_Sections.CurrentCell = Grid_Sections.Item(previousindex, 0)
                 jumpbuild = False
                 Exit Sub
             Else
@@ -289,12 +289,12 @@ Err:
         ' which asks for confirmation.
         jumpbuild = False
         index_section = 0
-        Grid_Sections.Rows(0).Cells(index_section).Selected = True
+        Grid_Sections.CurrentCell = Grid_Sections.Rows(0).Cells(index_section)
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         jumpbuild = False
         index_section = Grid_Sections.Columns.Count - 1
-        Grid_Sections.Rows(0).Cells(index_section).Selected = True
+        Grid_Sections.CurrentCell = Grid_Sections.Rows(0).Cells(index_section)
     End Sub
 
     Private Sub Img_Plot_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Img_Plot.MouseEnter

@@ -36,7 +36,7 @@ Partial Public Class Frm_Main
 
         jumpbuild = True
         index_section = STARTINDEXSECTION
-        Grid_Sections.Rows(0).Cells(index_section).Selected = True
+        Grid_Sections.CurrentCell = Grid_Sections.Rows(0).Cells(index_section)
         jumpbuild = False
         ' Scrolls the grid so the preselected section at STARTINDEXSECTION is visible.
         Grid_Sections.FirstDisplayedCell = Grid_Sections.CurrentCell

@@ -39,6 +39,7 @@ Partial Public Class Frm_Main
 
   Private Sub Lst_DataUnits_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Lst_DataUnits.SelectedIndexChanged
     If jumpout = True Then Exit Sub
+    Static s As Boolean
 
     ' The first call only sets the previous unit to the default and converts nothing.
     If s = False Then
@@ -340,6 +341,8 @@ Partial Public Class Frm_Main
 
     Static shiftX0 As Double
     Static shiftY0 As Double
+    Static firstbutton As String
+    Static mouseX0 As Double, mouseY0 As Double
     ' firstbutton records which button started the current drag. A move with no button resets it
     ' and stores the pan origin, so the next drag starts fresh.
     If e.Button.ToString = "Right" Then

@@ -255,7 +255,7 @@ Retry:
         '
         If filename = "" Then
             If index_section = 0 Then index_section = STARTINDEXSECTION
-            Grid_Sections.Rows(0).Cells(index_section).Selected = True
+            Grid_Sections.CurrentCell = Grid_Sections.Rows(0).Cells(index_section)
             Exit Sub
         End If
         '
@@ -305,7 +305,7 @@ Retry:
         Call Import_ContourFromFileGEO(filename, contour)
         If filename = "" Then
             If index_section = 0 Then index_section = STARTINDEXSECTION
-            Grid_Sections.Rows(0).Cells(index_section).Selected = True
+            Grid_Sections.CurrentCell = Grid_Sections.Rows(0).Cells(index_section)
             Exit Sub
         End If
         '

@@ -253,6 +253,9 @@ Partial Public Class Frm_Main
     ''' This is Nothing until first assigned, so a comparison against it must allow for that.
     ''' </summary>
     Private previousdataunit As String
+    Private sectionfilename As String = ""
+    Private workdirectory As String = ""
+    Private workdirectoryGEO As String = ""
     ''' <summary>
     ''' This is a plain variable, not a Const, so it can be reassigned despite its upper-case name.
     ''' </summary>

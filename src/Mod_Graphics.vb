@@ -231,6 +231,8 @@ Module Mod_Graphics
                 VAlign2 = TextSize.Height / 2
             Case VerticalAlignment.Top
                 VAlign2 = 0
+            Case VerticalAlignment.Baseline
+                VAlign2 = MyFont.GetHeight(MyGr) * MyFont.FontFamily.GetCellAscent(MyFont.Style) / MyFont.FontFamily.GetLineSpacing(MyFont.Style)
         End Select
         ' Translating first makes the rotation pivot on the anchor point, so the alignment
         ' offsets below are measured in the text's own rotated frame.
@@ -283,6 +285,7 @@ Module Mod_Graphics
         Bottom = 0
         Middle = 1
         Top = 2
+        Baseline = 3
     End Enum
 
     ''' <summary>
