@@ -9,10 +9,10 @@ runner=$(ls -d "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2
 # The program keeps its files under the user's configuration folder: give the tests their own.
 export HOME=$(mktemp -d) XDG_CONFIG_HOME="" MONO_IOMAP=all
 if [ -z "${DISPLAY:-}" ]; then
-  Xvfb :97 -screen 0 1600x1000x24 >/dev/null 2>&1 & xvfb=$!
+  Xvfb -displayfd 3 -screen 0 1600x1000x24 3>"$HOME/display" 2>/dev/null & xvfb=$!
   trap 'kill $xvfb 2>/dev/null' EXIT
-  export DISPLAY=:97
-  sleep 1
+  for i in $(seq 100); do [ -s "$HOME/display" ] && break; sleep 0.1; done
+  export DISPLAY=:$(cat "$HOME/display")
 fi
 set +e
 mono "$runner" "$out/PropSection.Tests.dll" -noshadow -parallel none -nologo "$@" | tee "$HOME/xunit.log"
