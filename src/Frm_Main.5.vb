@@ -42,6 +42,10 @@ Partial Public Class Frm_Main
         sectionOut.vyinfp = section.vyinfp * factorUnit
         sectionOut.vyinfu = section.vyinfu * factorUnit
         sectionOut.vysupp = section.vysupp * factorUnit
+        sectionOut.vysupu = section.vysupu * factorUnit
+        sectionOut.vzinfp = section.vzinfp * factorUnit
+        sectionOut.vzinfu = section.vzinfu * factorUnit
+        sectionOut.vzsupp = section.vzsupp * factorUnit
         sectionOut.vzsupu = section.vzsupu * factorUnit
         ' section.w must be allocated, or GetUpperBound throws. The copy keeps the same bounds,
         ' index 0 included.
