@@ -1,19 +1,14 @@
 ' Stand-in for Microsoft Excel and its interop assembly (Excel is a host program that can't run
 ' here). Only the members PropSection calls exist. Each workbook keeps its cells (value, bold,
 ' fill colour) and writes its first sheet, as tab-separated text, to
-' <temp folder>/<workbook name>.txt every time a cell changes, so that what Excel would show can
-' be read.
+' <temp folder>/<workbook name>.txt every time a cell value changes, so that what Excel would
+' show can be read. Bold and fill don't show in that text.
 Imports System.IO
-Imports System.Text
 
 Public Class Application
     Public Visible As Boolean
-    Public ReadOnly Workbooks As Workbooks
+    Public ReadOnly Workbooks As New Workbooks(Me)
     Private _screenUpdating As Boolean = True
-
-    Public Sub New()
-        Workbooks = New Workbooks(Me)
-    End Sub
 
     ''' <summary>False suspends the writing of the sheets until it is set back to True.</summary>
     Public Property ScreenUpdating As Boolean
@@ -23,7 +18,7 @@ Public Class Application
         Set(value As Boolean)
             _screenUpdating = value
             If value Then
-                For Each wb As Workbook In Workbooks.Liste
+                For Each wb As Workbook In Workbooks.Ouverts.Where(Function(w) w.App Is Me)
                     wb.Ecrire()
                 Next
             End If
@@ -32,8 +27,8 @@ Public Class Application
 End Class
 
 Public Class Workbooks
-    Private Shared nbClasseurs As Integer
-    Friend ReadOnly Liste As New List(Of Workbook)
+    ''' <summary>Every workbook added in this process, as Excel keeps them open (read by the tests).</summary>
+    Friend Shared ReadOnly Ouverts As New List(Of Workbook)
     Private ReadOnly app As Application
 
     Friend Sub New(app As Application)
@@ -42,68 +37,51 @@ Public Class Workbooks
 
     ''' <summary>Adds a workbook with one sheet, named Classeur1, Classeur2... in this process.</summary>
     Public Function Add(Optional Template As Object = Nothing) As Workbook
-        nbClasseurs += 1
-        Dim wb As New Workbook(app, "Classeur" & nbClasseurs)
-        Liste.Add(wb)
+        Dim wb As New Workbook(app, "Classeur" & (Ouverts.Count + 1))
+        Ouverts.Add(wb)
         Return wb
     End Function
 End Class
 
 Public Class Workbook
-    Public ReadOnly Name As String
-    Public ReadOnly Worksheets As Sheets
-    Friend ReadOnly app As Application
+    Friend ReadOnly App As Application
+    Friend ReadOnly Nom As String
+    Private ReadOnly feuille As Worksheet
 
-    Friend Sub New(app As Application, name As String)
-        Me.app = app
-        Me.Name = name
-        Worksheets = New Sheets(Me)
+    Friend Sub New(app As Application, nom As String)
+        Me.App = app
+        Me.Nom = nom
+        feuille = New Worksheet(Me)
         Ecrire()
     End Sub
 
-    ''' <summary>Path of the text file that shows the first sheet.</summary>
-    Public ReadOnly Property FullName As String
+    ''' <summary>The workbook's only sheet (Index 1).</summary>
+    Public ReadOnly Property Worksheets(ByVal Index As Integer) As Worksheet
         Get
-            Return Path.Combine(Path.GetTempPath(), Name & ".txt")
+            Return feuille
         End Get
     End Property
 
+    ''' <summary>Writes the sheet to the text file, unless ScreenUpdating is False.</summary>
     Friend Sub Ecrire()
-        If Not app.ScreenUpdating Then Exit Sub
-        Dim feuille As Worksheet = Worksheets(1)
-        Dim texte As New StringBuilder("# Excel stand-in (PropSection stubs/Excel): " & Name & ", sheet 1" & vbLf)
-        Dim nbLignes As Integer = 0, nbColonnes As Integer = 0
-        For Each cle As Long In feuille.Cellules.Keys
-            nbLignes = Math.Max(nbLignes, CInt(cle \ 65536))
-            nbColonnes = Math.Max(nbColonnes, CInt(cle Mod 65536))
-        Next
-        For r As Integer = 1 To nbLignes
+        If Not App.ScreenUpdating Then Exit Sub
+        Dim nbLignes = feuille.Cellules.Keys.Select(Function(k) k.Item1).DefaultIfEmpty().Max()
+        Dim nbColonnes = feuille.Cellules.Keys.Select(Function(k) k.Item2).DefaultIfEmpty().Max()
+        Dim lignes As New List(Of String) From {"# Excel stand-in (PropSection stubs/Excel): " & Nom & ", sheet 1"}
+        For r = 1 To nbLignes
             Dim valeurs(nbColonnes - 1) As String
-            For c As Integer = 1 To nbColonnes
-                valeurs(c - 1) = Convert.ToString(feuille.Cells(r, c).Value, Globalization.CultureInfo.InvariantCulture)
+            For c = 1 To nbColonnes
+                Dim cellule As Range = Nothing
+                If feuille.Cellules.TryGetValue(Tuple.Create(r, c), cellule) Then valeurs(c - 1) = Convert.ToString(cellule.Value, Globalization.CultureInfo.InvariantCulture)
             Next
-            texte.Append(String.Join(vbTab, valeurs)).Append(vbLf)
+            lignes.Add(String.Join(vbTab, valeurs))
         Next
-        File.WriteAllText(FullName, texte.ToString(), Encoding.UTF8)
+        File.WriteAllLines(Path.Combine(Path.GetTempPath(), Nom & ".txt"), lignes)
     End Sub
-End Class
-
-Public Class Sheets
-    Private ReadOnly feuilles As New List(Of Worksheet)
-
-    Friend Sub New(wb As Workbook)
-        feuilles.Add(New Worksheet(wb))
-    End Sub
-
-    Default Public ReadOnly Property Item(ByVal Index As Integer) As Worksheet
-        Get
-            Return feuilles(Index - 1)
-        End Get
-    End Property
 End Class
 
 Public Class Worksheet
-    Friend ReadOnly Cellules As New Dictionary(Of Long, Range)
+    Friend ReadOnly Cellules As New Dictionary(Of Tuple(Of Integer, Integer), Range)
     Friend ReadOnly Classeur As Workbook
 
     Friend Sub New(wb As Workbook)
@@ -112,15 +90,15 @@ Public Class Worksheet
 
     Public ReadOnly Property Application As Application
         Get
-            Return Classeur.app
+            Return Classeur.App
         End Get
     End Property
 
     ''' <summary>The cell at row, column (both from 1).</summary>
     Public ReadOnly Property Cells(ByVal RowIndex As Integer, ByVal ColumnIndex As Integer) As Range
         Get
-            Dim cle As Long = CLng(RowIndex) * 65536 + ColumnIndex
-            If Not Cellules.ContainsKey(cle) Then Cellules(cle) = New Range(Me, New List(Of Long) From {cle})
+            Dim cle = Tuple.Create(RowIndex, ColumnIndex)
+            If Not Cellules.ContainsKey(cle) Then Cellules(cle) = New Range(Classeur, RowIndex, ColumnIndex, Nothing)
             Return Cellules(cle)
         End Get
     End Property
@@ -128,44 +106,47 @@ Public Class Worksheet
     ''' <summary>The rectangle of cells between two corner cells.</summary>
     Public ReadOnly Property Range(ByVal Cell1 As Range, ByVal Cell2 As Range) As Range
         Get
-            Dim cles As New List(Of Long)
-            For r As Long = Math.Min(Cell1.Cles(0), Cell2.Cles(0)) \ 65536 To Math.Max(Cell1.Cles(0), Cell2.Cles(0)) \ 65536
-                For c As Long = Math.Min(Cell1.Cles(0) Mod 65536, Cell2.Cles(0) Mod 65536) To Math.Max(Cell1.Cles(0) Mod 65536, Cell2.Cles(0) Mod 65536)
-                    cles.Add(r * 65536 + c)
+            Dim liste As New List(Of Range)
+            For r = Math.Min(Cell1.Ligne, Cell2.Ligne) To Math.Max(Cell1.Ligne, Cell2.Ligne)
+                For c = Math.Min(Cell1.Colonne, Cell2.Colonne) To Math.Max(Cell1.Colonne, Cell2.Colonne)
+                    liste.Add(Cells(r, c))
                 Next
             Next
-            Return New Range(Me, cles)
+            Return New Range(Classeur, liste(0).Ligne, liste(0).Colonne, liste)
         End Get
     End Property
 
     ''' <summary>A whole column (only AutoFit is used on it).</summary>
     Public ReadOnly Property Columns(ByVal ColumnIndex As Integer) As Range
         Get
-            Return New Range(Me, New List(Of Long))
+            Return New Range(Classeur, 1, ColumnIndex, New List(Of Range))
         End Get
     End Property
 End Class
 
 Public Class Range
-    Friend ReadOnly Cles As List(Of Long)
-    Private ReadOnly feuille As Worksheet
+    Private ReadOnly classeur As Workbook
+    ''' <summary>The first cell's row and column.</summary>
+    Friend ReadOnly Ligne, Colonne As Integer
+    ''' <summary>The cells of a range of several cells; Nothing for a single cell.</summary>
+    Private ReadOnly liste As List(Of Range)
     Private _value As Object
-    Public ReadOnly Font As Font
-    Public ReadOnly Interior As Interior
+    Public ReadOnly Font As New Font(Me)
+    Public ReadOnly Interior As New Interior(Me)
 
-    Friend Sub New(ws As Worksheet, cles As List(Of Long))
-        feuille = ws
-        Me.Cles = cles
-        Font = New Font(Me)
-        Interior = New Interior(Me)
+    Friend Sub New(wb As Workbook, ligne As Integer, colonne As Integer, cellules As List(Of Range))
+        classeur = wb
+        Me.Ligne = ligne
+        Me.Colonne = colonne
+        liste = cellules
     End Sub
 
     ''' <summary>The cells this range covers (itself for a single cell).</summary>
-    Friend Iterator Function Cellules() As IEnumerable(Of Range)
-        For Each cle As Long In Cles
-            Yield feuille.Cells(CInt(cle \ 65536), CInt(cle Mod 65536))
-        Next
-    End Function
+    Friend ReadOnly Property Cellules As IEnumerable(Of Range)
+        Get
+            Return If(liste, {Me})
+        End Get
+    End Property
 
     Public Property Value As Object
         Get
@@ -173,7 +154,7 @@ Public Class Range
         End Get
         Set(v As Object)
             _value = v
-            feuille.Classeur.Ecrire()
+            classeur.Ecrire()
         End Set
     End Property
 
@@ -196,7 +177,7 @@ Public Class Font
             Return _bold
         End Get
         Set(v As Object)
-            For Each c As Range In plage.Cellules()
+            For Each c In plage.Cellules
                 c.Font._bold = CBool(v)
             Next
         End Set
@@ -216,7 +197,7 @@ Public Class Interior
             Return _color
         End Get
         Set(v As Object)
-            For Each c As Range In plage.Cellules()
+            For Each c In plage.Cellules
                 c.Interior._color = v
             Next
         End Set
