@@ -1,6 +1,5 @@
 Module Mod_Internet
 
-    Dim AdresseInternet As String = "https://www.editeur-logiciel.example/maj"
     Dim FichierUpDate As String = "Update_" & Application.ProductName & ".txt"
 
     ''' <summary>
@@ -28,7 +27,8 @@ Module Mod_Internet
 
         If My.Computer.Network.IsAvailable Then
             flag = True
-            adrinternet = AdresseInternet & "/" & FichierUpDate
+            ' L'adresse est le paramètre AdresseInternet de PropSection.exe.config.
+            adrinternet = My.Settings.AdresseInternet & "/" & FichierUpDate
             filelocal = RepLogiciel_Config & "\" & FichierUpDate
             Try
                 ' DownloadFile without the overwrite flag throws when the target already exists,
@@ -51,10 +51,13 @@ Module Mod_Internet
                     ' UBound + 1 is the number of dotted parts, e.g. "2.1.3" gives 3.
                     ivinternet = UBound(vinternet) + 1
                     ivlogicielvm = UBound(vlogicielvm) + 1
-                    ' Parts are compared numerically by position. The first remote part greater
-                    ' than the local one jumps straight to the notice.
+                    ' Parts are compared numerically by position. The first part that differs
+                    ' decides: a greater remote part jumps straight to the notice, a smaller one
+                    ' means the remote version is older (ivinternet = 0 leads to the up-to-date
+                    ' branch).
                     For indice = 0 To Math.Min(ivinternet, ivlogicielvm) - 1
                         If Val(vinternet(indice)) > Val(vlogicielvm(indice)) Then GoTo SuiteVersion
+                        If Val(vinternet(indice)) < Val(vlogicielvm(indice)) Then ivinternet = 0 : Exit For
                     Next
                     ' When every shared part is equal, a remote version with more parts counts as
                     ' newer, e.g. "2.1.3" against "2.1".
