@@ -15,7 +15,7 @@ if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:$(cat "$HOME/display")
 fi
 set +e
-mono "$runner" "$out/PropSection.Tests.dll" -noshadow -noappdomain -parallel none -nologo "$@" | tee "$HOME/xunit.log"
+mono "$runner" "$out/PropSection.Tests.dll" -noshadow -parallel none -nologo "$@" | tee "$HOME/xunit.log"
 rc=${PIPESTATUS[0]}
 set -e
 # The plain closing line: N passed, N failed.

@@ -32,6 +32,8 @@ Public Module UI
             t.IsBackground = True
             t.Start()
             ready.WaitOne()
+            ' The message loop must end before the test domain unloads.
+            AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() marshal.Invoke(New Action(AddressOf Application.ExitThread))
         End If
         Dim err As Exception = Nothing
         marshal.Invoke(Sub()
