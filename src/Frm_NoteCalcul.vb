@@ -18,7 +18,7 @@ Public Class Frm_NoteCalcul
 
     Public Sub New()
         Text = "Note de calcul"
-        Size = New Size(900, 960)
+        Size = New Size(900, Math.Min(960, Screen.PrimaryScreen.WorkingArea.Height))
         StartPosition = FormStartPosition.CenterParent
         ShowInTaskbar = False
         Lst_Zoom.DropDownStyle = ComboBoxStyle.DropDownList
