@@ -110,7 +110,7 @@ Partial Public Class Frm_Main
         Frm_Help_Proprietes.Show()
     End Sub
 
-    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
         Frm_Help_Informations.Show()
     End Sub
 

@@ -88,6 +88,7 @@ Partial Class Frm_Main
         Me.Grp_Infos = New System.Windows.Forms.GroupBox
         Me.CheckBox1 = New System.Windows.Forms.CheckBox
         Me.Button6 = New System.Windows.Forms.Button
+        Me.Button8 = New System.Windows.Forms.Button
         Me.Chk_CentresGS = New System.Windows.Forms.CheckBox
         Me.Chk_ReperePrincipal = New System.Windows.Forms.CheckBox
         Me.Chk_ANP = New System.Windows.Forms.CheckBox
@@ -768,6 +769,7 @@ Partial Class Frm_Main
         '
         Me.Grp_Infos.Controls.Add(Me.CheckBox1)
         Me.Grp_Infos.Controls.Add(Me.Button6)
+        Me.Grp_Infos.Controls.Add(Me.Button8)
         Me.Grp_Infos.Controls.Add(Me.Chk_CentresGS)
         Me.Grp_Infos.Controls.Add(Me.Chk_ReperePrincipal)
         Me.Grp_Infos.Controls.Add(Me.Chk_ANP)
@@ -803,6 +805,16 @@ Partial Class Frm_Main
         Me.Button6.TabIndex = 35
         Me.Button6.Text = "?"
         Me.Button6.UseVisualStyleBackColor = True
+        '
+        'Button8
+        '
+        Me.Button8.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Button8.Location = New System.Drawing.Point(153, -1)
+        Me.Button8.Name = "Button8"
+        Me.Button8.Size = New System.Drawing.Size(20, 19)
+        Me.Button8.TabIndex = 36
+        Me.Button8.Text = "?"
+        Me.Button8.UseVisualStyleBackColor = True
         '
         'Chk_CentresGS
         '

@@ -116,6 +116,7 @@ Partial Public Class Frm_Main
     Friend WithEvents Btn_Help_Chemin As System.Windows.Forms.Button
     Friend WithEvents Button6 As System.Windows.Forms.Button
     Friend WithEvents Button7 As System.Windows.Forms.Button
+    Friend WithEvents Button8 As System.Windows.Forms.Button
     Friend WithEvents Btn_Help_Properties As System.Windows.Forms.Button
     Friend WithEvents img_Expert As System.Windows.Forms.PictureBox
     Friend WithEvents Col_Dimensions As System.Windows.Forms.DataGridViewTextBoxColumn
