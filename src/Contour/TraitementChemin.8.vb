@@ -137,7 +137,7 @@ Partial Public Class TraitementChemin
         Dim nbOccur As Integer = 0, j As Integer = 0
         For i = 1 To cheminTest.nbactions
             'Vérifie que les segments on une longueur non nulle:
-            If InStr(cheminTest.codeaction(i), "SGDR") Then
+            If cheminTest.codeaction(i) = "SEGDR" Then
                 If cheminTest.param1(i) < 0 Then Throw New Exception("La longueur du segment " & i & " est inférieur à 0")
             End If
             'Vérifie l'épaisseur des segements, et l'absence des branchements
