@@ -243,6 +243,13 @@ Partial Public Class Frm_ContourChemin
         row = Grid_ContourChemin.CurrentCell.RowIndex
 
         If col > 0 Then
+            ' Sous Mono, une valeur écrite dans la ligne d'ajout est perdue : la ligne est d'abord ajoutée
+            If Grid_ContourChemin.Rows(row).IsNewRow And Type.GetType("Mono.Runtime") IsNot Nothing Then
+                CellEndEdit = True
+                Grid_ContourChemin.Rows.Add()
+                Grid_ContourChemin.CurrentCell = Grid_ContourChemin(col, row)
+                CellEndEdit = False
+            End If
 
             Grid_ContourChemin(col, row).Value = Lst_Actions.Text
 

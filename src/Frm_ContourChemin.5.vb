@@ -477,6 +477,12 @@ Partial Public Class Frm_ContourChemin
         draw_ImgChemin = False : Img_Chemin.Invalidate()
         Grid_ContourChemin.EndEdit()
         Grid_ContourChemin.Rows.Clear()
+        ' Sous Mono, une valeur écrite dans la ligne d'ajout est perdue (la 1ère ligne y est une ligne ordinaire)
+        ' et une cellule n'est modifiable que si sa colonne l'est (Windows rend la colonne modifiable pour elle)
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            Col_Valeur1.ReadOnly = False : Col_Valeur2.ReadOnly = False : Col_Valeur3.ReadOnly = False
+            Grid_ContourChemin.Rows.Add()
+        End If
         Grid_ContourChemin(1, 0).Value = CheminAction.Item(Enu_CheminAction.Segment_droit)
         ' Saved grid starts as one row of 8 columns holding the default straight-segment action.
         ReDim grid_save(0 To 7, 0 To 0)
