@@ -412,6 +412,76 @@ Partial Public Class Frm_ContourChemin
         End If
     End Sub
 
+    Private Sub Menu_Ouvrir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Ouvrir.Click
+        Dim idchemin As Integer, chemfilepath As String
+        Dim nbrows As Int16, nbcol As Int16
+        Dim irow As Integer, icol As Integer
+        Dim sectionmince As Boolean, epaisseur As String
+        Dim cellules(,) As String
+
+        With Dialog_OpenFile
+            .Filter = "Fichiers chemin (*.chem)|*.chem"
+            .FileName = ""
+            If _contourchemfilename = "" Then .InitialDirectory = Dossiers.data _
+            Else .InitialDirectory = FilePath(_contourchemfilename)
+        End With
+        If Dialog_OpenFile.ShowDialog <> Windows.Forms.DialogResult.OK Then Exit Sub
+        If Dialog_OpenFile.FileName = "" Then Exit Sub
+        chemfilepath = Dialog_OpenFile.FileName
+
+        '. Lecture complète du fichier (format de Menu_Enregistrer_Click) avant de toucher au grid
+        idchemin = FreeFile()
+        Try
+            FileOpen(idchemin, chemfilepath, OpenMode.Input)
+            sectionmince = CBool(LineInput(idchemin))
+            LineInput(idchemin)
+            epaisseur = LineInput(idchemin)
+            nbrows = CShort(LineInput(idchemin))
+            nbcol = CShort(LineInput(idchemin))
+            If nbcol <> Grid_ContourChemin.Columns.Count Then Throw New Exception()
+            ReDim cellules(0 To nbcol - 1, 0 To nbrows - 1)
+            For irow = 0 To nbrows - 1
+                For icol = 0 To nbcol - 1
+                    cellules(icol, irow) = LineInput(idchemin)
+                Next
+            Next
+        Catch ex As Exception
+            MsgBox("Problème de lecture du contour chemin " & chemfilepath, MsgBoxStyle.OkOnly, APPTITLE)
+            Exit Sub
+        Finally
+            FileClose(idchemin)
+        End Try
+
+        '. Remplissage du grid comme Menu_AnnulerModifications_Click
+        CellEndEdit = True
+        Grid_ContourChemin.Rows.Clear()
+        jumpchange = True
+        Grp_SectionMince.Enabled = sectionmince
+        Lbl_SectionMince.Visible = sectionmince
+        Txt_Epaisseur.Text = epaisseur
+        epaisseurdefaut = Val(PFormat(Txt_Epaisseur.Text))
+        jumpchange = False
+        For irow = 1 To nbrows - 1
+            Grid_ContourChemin.Rows.Add()
+        Next
+        For irow = 0 To nbrows - 1
+            For icol = 0 To nbcol - 1
+                Grid_ContourChemin(icol, irow).Value = cellules(icol, irow)
+            Next
+        Next
+        Grid_ContourChemin.CurrentCell = Grid_ContourChemin(1, 0)
+        Lst_Actions.Visible = False
+        etapechanged = 1
+
+        BuildAndDraw_Chemin()
+        CellEndEdit = False
+
+        '. Nom et titre comme à l'enregistrement ; le fichier ouvert devient le point de retour de l'annulation
+        _contourchemfilename = Mid(chemfilepath, 1, Len(chemfilepath) - 5)
+        Sauvegarder_Chemin()
+        Me.Text = "Contour Chemin - " & FileBaseNameShort(_contourchemfilename)
+    End Sub
+
     Private Sub Btn_Quitter_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Quitter.Click
         Dim rep As Int16, msgtext As String
         msgtext = "Quitter sans transférer ?" & ControlChars.Lf & ControlChars.Lf
