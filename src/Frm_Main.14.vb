@@ -154,6 +154,10 @@ Err:
         ' jumpbuild is set while the selection is moved back in code, so that move does not run
         ' this handler again.
         If jumpbuild Then Exit Sub
+        ' Sous Mono, un clic ou une flèche change la sélection cellule par cellule, avec un
+        ' SelectionChanged à chaque pas : les états de passage (deux cellules, ou aucune alors que la
+        ' cellule courante est déjà la nouvelle) sont ignorés, le dernier pas construit la section.
+        If Grid_Sections.SelectedCells.Count > 1 OrElse (Grid_Sections.SelectedCells.Count = 0 AndAlso Grid_Sections.CurrentCell IsNot Nothing AndAlso Grid_Sections.CurrentCell.ColumnIndex <> previousindex) Then Exit Sub
 
         ' If the selection becomes empty, the previous column is reselected so SelectedCells(0)
         ' below always has a cell.
