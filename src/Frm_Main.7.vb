@@ -107,8 +107,9 @@ Partial Public Class Frm_Main
           TriFillBrush(0) = TriFillBrush(tri)
         End If
         DisplayInfoTri(tri)
-        ' Places the label below the cursor, centred horizontally on it.
-        Lbl_InfoTri.Top = Frame_DessinSection.Top + Img_Plot.Top + e.Y + 1.4 * Me.Cursor.Size.Height
+        ' Places the label below the cursor, centred horizontally on it. (Cursor.Size vaut 0 sous
+        ' Mono : l'étiquette couvrait le pointeur et MouseLeave la cachait aussitôt.)
+        Lbl_InfoTri.Top = Frame_DessinSection.Top + Img_Plot.Top + e.Y + 1.4 * SystemInformation.CursorSize.Height
         Lbl_InfoTri.Left = Frame_DessinSection.Left + Img_Plot.Left - 0.5 * Lbl_InfoTri.Width + e.X
         Img_Plot.Invalidate()
       End If
@@ -445,8 +446,11 @@ Partial Public Class Frm_Main
     axesandpoints.drawShearCentre = False
     axesandpoints.drawANP = False
     axesandpoints.drawyOz = False
+    ' Ses propres paramètres d'affichage : MyParAff reste celui de Img_Plot, que lisent le clic
+    ' sur un triangle et le zoom par rectangle.
+    Static MyParAffParam As STR_PLOT
     Call Draw_Section(e.Graphics, sender.clientrectangle.width, sender.clientrectangle.height, sender.backcolor,
-                      MyParAff, ShiftX, ShiftY, Zoom, selection, cotation_param, contour_param,
+                      MyParAffParam, ShiftX, ShiftY, Zoom, selection, cotation_param, contour_param,
                       mesh_param, drawcotation, drawtriangles, axesandpoints, True)
 
   End Sub
