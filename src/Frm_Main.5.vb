@@ -249,6 +249,7 @@ Partial Public Class Frm_Main
         FileClose(nb)
 
         Contour.name = filenam
+        Contour.unit = "cm"
         Contour.nodes.nbnodes = nbNodes
         Contour.segments.nbsegments = NbSeg
         ReDim Contour.nodes.x(nbNodes)

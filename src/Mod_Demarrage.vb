@@ -62,9 +62,9 @@ Module Mod_Demarrage
                         End If
                         ' Windows lance depuis un autre rep => Définit le répertoire de travail actif
                         notice = System.Environment.GetCommandLineArgs(0)
-                        ' This keeps everything before the last backslash, so
-                        ' "C:\App\Prop.exe" gives "C:\App".
-                        curDir = notice.Substring(0, notice.LastIndexOf("\"c))
+                        ' This keeps everything before the last folder separator, so
+                        ' "C:\App\Prop.exe" gives "C:\App" ("/" under Mono on Linux).
+                        curDir = notice.Substring(0, notice.LastIndexOf(IO.Path.DirectorySeparatorChar))
                         ChDir(curDir)
                         myProp = calculProp(myContour)
                         createFicherResultat(myProp, myContour.name, myContour.unit)
@@ -87,7 +87,7 @@ Module Mod_Demarrage
                     Exit Sub
             End Select
             notice = System.Environment.GetCommandLineArgs(0)
-            curDir = notice.Substring(0, notice.LastIndexOf("\"c))
+            curDir = notice.Substring(0, notice.LastIndexOf(IO.Path.DirectorySeparatorChar))
             ChDir(curDir)
             ' A contour that failed to load is not computed, and no report is written.
             If myContour.name = "Error" Then Exit Sub
@@ -103,9 +103,10 @@ Module Mod_Demarrage
     End Sub
     Private Function lectureProp(ByVal fileName As String) As List(Of String)
         Dim propList As New List(Of String)
-        ' Chr(92) is the backslash. Each listed name is prefixed with the list file's folder.
+        ' Chr(92) is the backslash ("/" too under Mono on Linux). Each listed name is prefixed
+        ' with the list file's folder.
         ' For example, "D:\w\list.prop" with the line "a.cont" gives "D:\w\a.cont".
-        Dim str() As String = fileName.Split(Chr(92))
+        Dim str() As String = fileName.Split(Chr(92), IO.Path.DirectorySeparatorChar)
         Dim curDir As String = fileName.Replace(str(str.GetUpperBound(0)), "")
         Dim lecFic As IO.StreamReader
         Dim strLine As String = Nothing
