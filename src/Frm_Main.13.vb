@@ -64,8 +64,11 @@ erreur:
 
     Private Sub Menu_ImportGEO_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Menu_ImportGEO.Click
         Load_SectionContourFromFileGEO()
-        ' The first cell is selected after import, as Menu_OpenContour expects.
+        ' The first cell is selected after import, as Menu_OpenContour expects. Après un import
+        ' réussi (index_section = 0), jumpbuild évite de redemander un fichier contour.
+        jumpbuild = (index_section = 0)
         Grid_Sections.CurrentCell = Grid_Sections.Rows(0).Cells(0)
+        jumpbuild = False
     End Sub
 
     Private Sub Menu_ExportGEO_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Menu_ExportGEO.Click
@@ -156,7 +159,7 @@ erreur:
 
             ' Rd is the bare file name, without its folder. It goes into the header and the
             ' confirmation message.
-            nbcar = InStrRev(ac, "\")
+            nbcar = Math.Max(InStrRev(ac, "\"), InStrRev(ac, IO.Path.DirectorySeparatorChar))
             If nbcar = 0 Then
                 Rd = ac
             Else
@@ -188,9 +191,11 @@ erreur:
             ' The count line must come before the point lines. Arrays are 1-based.
             PrintLine(num_unit, CStr(contour.nodes.nbnodes))
             lignes = ""
+            ' Coordinates are stored in cm (or mm) and written in metres, so 25 cm becomes 0.25.
+            ' Un contour en mm (chemin, fichier mm) est divisé par 1000.
+            Dim ech As Double = If(contour.unit = "mm", 1000, 100)
             For i = 1 To contour.nodes.nbnodes
-                ' Coordinates are stored in cm and written in metres, so 25 becomes 0.25.
-                lignes = i & " " & PFormat(contour.nodes.x(i) / 100) & " " & PFormat(contour.nodes.y(i) / 100) & " 1 1.00"
+                lignes = i & " " & PFormat(contour.nodes.x(i) / ech) & " " & PFormat(contour.nodes.y(i) / ech) & " 1 1.00"
                 PrintLine(num_unit, lignes)
             Next
             PrintLine(num_unit, "$courbes")

@@ -119,7 +119,9 @@ Partial Public Class Frm_Main
         If unit <> "cm" And unit <> "mm" Then
             ' The count must be followed by a space. Without one, InStr returns 0, Mid gives ""
             ' and Val gives 0 nodes.
-            If IsNumeric(unit) Then NbNodes = Val(Mid(unit, 1, InStr(unit, " ")))
+            ' Seul le nombre avant l'espace est testé : IsNumeric("4 0") est faux hors d'une
+            ' culture qui sépare les milliers par une espace.
+            If IsNumeric(Mid(unit, 1, InStr(unit, " "))) Then NbNodes = Val(Mid(unit, 1, InStr(unit, " ")))
             unit = "cm"
             ' pas de déclaration de l'unité
         Else
@@ -186,6 +188,7 @@ Partial Public Class Frm_Main
         Dim nb As Short
         Dim filename, line, txt As String
         Dim i As Integer
+        Dim xm, ym As Double
 
         nb = FreeFile()
         filename = filenam & ".geo"
@@ -212,11 +215,12 @@ Partial Public Class Frm_Main
         ReDim y(nbNodes)
         For i = 1 To nbNodes       'input de la   "i"eme ligne geometrique
             Input(nb, idb)
-            Input(nb, x(i))
-            ' Coordinates in this format are multiplied by 100 so that they end up in cm.
-            x(i) = x(i) * 100 ' convert en cm
-            Input(nb, y(i))
-            y(i) = y(i) * 100 ' convert en cm
+            ' Coordinates in this format are multiplied by 100 so that they end up in cm. Lus en
+            ' Double, puis convertis : la conversion en Single vient après le produit.
+            Input(nb, xm)
+            x(i) = xm * 100 ' convert en cm
+            Input(nb, ym)
+            y(i) = ym * 100 ' convert en cm
             ' A trailing text field ends each point record and is ignored.
             Input(nb, txt)
         Next
