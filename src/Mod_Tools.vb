@@ -290,15 +290,16 @@ err_Diversa:
     End Function
 
     Public Function FilePath(ByRef filename As String) As String
-        ' Sous Mono (Linux), les chemins des dialogues de fichiers séparent les dossiers par "/".
-        Dim ip As Int16 = Math.Max(InStrRev(filename, "\"), InStrRev(filename, IO.Path.DirectorySeparatorChar))
+        ' "/" compte aussi : les dialogues de fichiers de Mono rendent des chemins avec "/"
+        Dim ip As Int16 = Math.Max(InStrRev(filename, "\"), InStrRev(filename, "/"))
         ' Returns the folder without its trailing backslash, so "C:\a\b.txt" gives "C:\a". No
         ' backslash, or one only in first position, gives "".
         If ip > 1 Then Return Mid(filename, 1, ip - 1) Else Return ""
     End Function
 
     Public Function FileBaseNameShort(ByRef filename As String) As String
-        Dim ip As Int16 = Math.Max(InStrRev(filename, "\"), InStrRev(filename, IO.Path.DirectorySeparatorChar))
+        ' "/" compte aussi : les dialogues de fichiers de Mono rendent des chemins avec "/"
+        Dim ip As Int16 = Math.Max(InStrRev(filename, "\"), InStrRev(filename, "/"))
         Dim iD As Int16 = InStrRev(filename, ".")
         ' The extension is stripped only when the dot lies after the last backslash and leaves at
         ' least two characters of name. "C:\d\file.txt" gives "file", "C:\d\a.txt" gives "a.txt",
