@@ -230,6 +230,7 @@ Partial Public Class Frm_ContourChemin
         Dim coefff As Object
         Dim coeff2 As Object
 
+        Static revalidation As Boolean
         If CellEndEdit Then Exit Sub
 
         Col = e.ColumnIndex
@@ -313,6 +314,7 @@ Partial Public Class Frm_ContourChemin
         Exit Sub
 
 erreur_err:
+        If revalidation Then e.Cancel = True : Exit Sub
         Grid_ContourChemin.Item(Col + 1, Row).ErrorText = errortext
         MsgBox(errortext, MsgBoxStyle.OkOnly, APPTITLE)
         ' Cancel keeps the cell from being left. The edit is then restarted with the whole text
@@ -322,7 +324,10 @@ erreur_err:
         ' passes validation, so clicks and end-of-edit handling are ignored until then.
         jumpchange = True
 
+        ' Sous Mono, EndEdit revalide la cellule : ce second passage annule sans nouveau message.
+        revalidation = True
         Grid_ContourChemin.EndEdit()
+        revalidation = False
         Grid_ContourChemin.CurrentCell = Grid_ContourChemin.Item(Col, Row)
         Grid_ContourChemin.BeginEdit(True)
         Grid_ContourChemin.Select()

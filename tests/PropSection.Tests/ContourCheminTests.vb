@@ -129,4 +129,27 @@ Public Class ContourCheminTests
         Assert.True(String.IsNullOrEmpty(erreur("SEGDRVPT")))
     End Sub
 
+    <Fact>
+    Public Sub UneValeurSaisieInvalideEstRefuseeUneFoisEtLaCelluleGardeSaValeur()
+        Dim m = UI.MainForm()
+        UI.Run(Sub()
+                   Dim c = Editeur(m, False)
+                   Decrire(c, "Segment droit;100")
+                   Dim g = c.Grid_ContourChemin
+                   g.CurrentCell = g(3, 0)
+                   g.BeginEdit(True)
+                   g.EditingControl.Text = "-50"
+                   UI.Messages.Clear()
+                   g.EndEdit()
+                   Assert.Equal({"Longueur invalide !"}, UI.Messages)
+                   Assert.Equal("100", CStr(g(3, 0).Value))
+                   g.EditingControl.Text = "80"
+                   g.EndEdit()
+                   Assert.Equal("80", CStr(g(3, 0).Value))
+                   UI.Answers.Enqueue(DialogResult.Yes)
+                   c.Btn_Quitter.PerformClick()
+                   Application.DoEvents()
+               End Sub)
+    End Sub
+
 End Class
