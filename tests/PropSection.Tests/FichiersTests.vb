@@ -11,7 +11,7 @@ Public Class FichiersTests
         Dim src = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "examples"))
         Dim dest = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(dest)
-        For Each f In Directory.GetFiles(src)
+        For Each f In Directory.GetFiles(src).Where(Function(n) Not n.EndsWith(".res"))
             File.Copy(f, Path.Combine(dest, Path.GetFileName(f)))
         Next
         Return dest
