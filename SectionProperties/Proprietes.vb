@@ -144,7 +144,7 @@ Friend Module Proprietes
         Dim rayon As Double = Math.Sqrt(demiDiff * demiDiff + s.IyzGu * s.IyzGu)
         Dim moy As Double = (s.IyGu + s.IzGu) / 2
         Dim teta As Double = 0
-        If rayon > 0.000000001 * moy Then
+        If rayon > 0.000001 * moy Then ' à la précision des coordonnées (Single)
             teta = Math.Atan2(-s.IyzGu, demiDiff) / 2
             If teta <= -Math.PI / 2 + 0.000000000000001 Then teta += Math.PI
         End If

@@ -98,6 +98,12 @@ Public Class SectionPropertiesTests
             Proche(Math.PI * 10 ^ 4 / 32, s.It, 0.01)
             Assert.Equal(0.0, s.yCu, 6) : Assert.Equal(0.0, s.zCu, 6)
         Next
+        ' Coordonnées arrondies en Single, comme la fenêtre les lit : section isotrope, θ = 0
+        Dim anneau = Boucles("cm", 1000, Tourner(Cercle(6, 97), 0.1234), Tourner(Cercle(5.2, 97, True), 0.1234))
+        For k As Integer = 1 To anneau.nodes.nbnodes
+            anneau.nodes.x(k) = CSng(anneau.nodes.x(k) + 3) : anneau.nodes.y(k) = CSng(anneau.nodes.y(k) + 7)
+        Next
+        Assert.Equal(0.0, Calculer(anneau).tetau)
     End Sub
 
     <Fact>
