@@ -283,17 +283,14 @@ erreur:
     End Sub
 
     Private Sub Menu_Elem3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Menu_Elem3.Click
-        ' Elem6 takes Elem3's previous state before Elem3 is inverted. The pair stays mutually
-        ' exclusive if exactly one was checked beforehand.
-        Menu_Elem6.Checked = Menu_Elem3.Checked
-        Menu_Elem3.Checked = Not Menu_Elem3.Checked
+        Menu_Elem6.Checked = False
+        Menu_Elem3.Checked = True
         Lbl_NbNoeudsElem.Text = "Eléments triangles à 3 noeuds"
     End Sub
 
     Private Sub Menu_Elem6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Menu_Elem6.Click
-        ' Same swap as Menu_Elem3_Click, mirrored.
-        Menu_Elem3.Checked = Menu_Elem6.Checked
-        Menu_Elem6.Checked = Not Menu_Elem6.Checked
+        Menu_Elem3.Checked = False
+        Menu_Elem6.Checked = True
         Lbl_NbNoeudsElem.Text = "Eléments triangles à 6 noeuds"
     End Sub
 

@@ -175,6 +175,7 @@ Public Class FenetreTests
                    f.Btn_CalculateProperties.PerformClick()
                    Assert.Equal(Color.Brown, f.Grid_Properties.DefaultCellStyle.ForeColor)
                    f.Menu_Elem3.PerformClick()
+                   f.Menu_Elem3.PerformClick() ' the item already checked stays checked
                    Assert.True(f.Menu_Elem3.Checked And Not f.Menu_Elem6.Checked)
                    Assert.Equal("Eléments triangles à 3 noeuds", f.Lbl_NbNoeudsElem.Text)
                    f.Btn_CalculateProperties.PerformClick()
