@@ -499,10 +499,10 @@ Partial Public Class TraitementChemin
 
                 If att_ful_dis_rel And (u = 1 Or (Math.Abs(dis_rel) < 10 And Math.Abs(ful_dis_rel) < 10)) Then
 
-                    ' And binds tighter than Or, so the ±2 limit for an end branch applies in pass
-                    ' 1 as well, while the ±0.5 limit for a start branch applies only in pass 0.
-                    If u = 0 And (dep And ((ful_dis_rel > 0.5 Or ful_dis_rel < -0.5))) Or _
-                       (Not dep And (ful_dis_rel > 2 Or ful_dis_rel < -2)) Then
+                    ' As in the forward search, the ±2 limit for an end branch and the ±0.5 limit
+                    ' for a start branch apply only in pass 0.
+                    If u = 0 And ((dep And ((ful_dis_rel > 0.5 Or ful_dis_rel < -0.5))) Or _
+                       (Not dep And (ful_dis_rel > 2 Or ful_dis_rel < -2))) Then
                         GoTo ligneSuivi
                     End If
 
