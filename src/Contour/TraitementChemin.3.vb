@@ -67,7 +67,7 @@ Partial Public Class TraitementChemin
 			Dim repeat As Boolean = False
 
 			Do
-				If segments(cpt_S_2 + 1).longueur = 0 Then Exit Do
+				If segments(cpt_S_2 + 1).longueur = 0 Then t1 = Double.NaN : t2 = Double.NaN : Exit Do
 				' Définition des paramètres
 				Dim dist_S_C_int_pre As Double = 0
 				Dim dist_S_C_int_suiv As Double = 0
@@ -170,6 +170,7 @@ Partial Public Class TraitementChemin
 						cpt_S_3 += -1
 						liste_noeuds.Remove(liste_noeuds(liste_noeuds.Count - 1))
 						nbr_X += -1
+						cpt_S_2 += 1
 						cpt_S += 1
 					Else
 						cpt_S_2 += 1
@@ -244,6 +245,7 @@ Partial Public Class TraitementChemin
 						dist_min_3 = Sqrt((segments(cpt_S_2 + 1).ligneExt.point_B.X - segments(cpt_S_2 + 1).ligneExt.point_A.X) ^ 2 + (segments(cpt_S_2 + 1).ligneExt.point_B.Y - segments(cpt_S_2 + 1).ligneExt.point_A.Y) ^ 2)
 					End If
 					alle2 = Min(dist_min_2, dist_min_3)
+					bord.numPA = liste_noeuds.Count - 1
 					If dist_min_1 > alle2 / 25 Then
 						liste_noeuds.Add(Pt_int)
 						bord.numPA = liste_noeuds.Count - 1
@@ -343,9 +345,9 @@ Partial Public Class TraitementChemin
 		If cpt_S > segments.Count Then
 			nbr_X += -(cpt_S - (segments.Count - 1))
 			For cpt_S_3 = 0 To nbr_X
-				liste_noeuds.Remove(liste_noeuds(cpt_S_3))
+				liste_noeuds.Remove(liste_noeuds(0))
 			Next
-			For cpt_S = 0 To bords.Count - 1
+			For cpt_S = bords.Count - 1 To 0 Step -1
 				bord.numPA = bords(cpt_S).numPA - nbr_X - 1
 				bord.numPB = bords(cpt_S).numPB - nbr_X - 1
 				If bord.numPA < 0 Then
