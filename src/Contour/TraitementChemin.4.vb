@@ -169,6 +169,7 @@ Partial Public Class TraitementChemin
         ReDim contourPl.nodes.y(nodeTotal - 1)
 
         nodeTotal = 0
+        Dim segIndex As Integer = 0
         For i As Integer = 1 To ssection_func.Count
             With ssection_func(i - 1)
                 nbrseg = 0
@@ -179,18 +180,20 @@ Partial Public Class TraitementChemin
 
                     If j > .cont(0).nodes.nbnodes - 2 Then
                         If ssection_func(i - 1).section_fermee = True Then
-                            contourPl.segments.startnode(nodeTotal) = nodeTotal + 1
+                            contourPl.segments.startnode(segIndex) = nodeTotal + 1
                             ' Only the last node of a subsection reaches here. For a closed
                             ' subsection it links back to that subsection's first node in 1-based
                             ' numbering. Example: 4 nodes starting at index 0 make node 4 link to
                             ' node 1.
-                            contourPl.segments.endnode(nodeTotal) = nodeTotal - (.cont(0).nodes.nbnodes - 2)
+                            contourPl.segments.endnode(segIndex) = nodeTotal - (.cont(0).nodes.nbnodes - 2)
+                            segIndex += 1
                         End If
                     Else
-                        ' A segment is stored at the index of its start node, with 1-based node
+                        ' A segment is stored at the next free segment index, with 1-based node
                         ' numbers in startnode and endnode.
-                        contourPl.segments.startnode(nodeTotal) = nodeTotal + 1
-                        contourPl.segments.endnode(nodeTotal) = nodeTotal + 2
+                        contourPl.segments.startnode(segIndex) = nodeTotal + 1
+                        contourPl.segments.endnode(segIndex) = nodeTotal + 2
+                        segIndex += 1
                     End If
                     nodeTotal = nodeTotal + 1
                 Next
@@ -447,8 +450,8 @@ Partial Public Class TraitementChemin
         ' Unsigned angle between the direction vectors of the two segments, from their dot
         ' product, in 0 to 180 degrees. Reversing either segment turns θ into 180-θ. Both segments
         ' must have nonzero length. Example: directions (1,0) and (0,1) give 90.
-        angleIntersecNorm = (Math.Acos((axeX_courant * axeX_prec + axeY_courant * axeY_prec) /
-                           (distAxeCour * distAxePrec))) / Math.PI * 180
+        angleIntersecNorm = (Math.Acos(Math.Max(-1.0, Math.Min(1.0, (axeX_courant * axeX_prec + axeY_courant * axeY_prec) /
+                           (distAxeCour * distAxePrec))))) / Math.PI * 180
     End Function
 
 
