@@ -226,6 +226,16 @@ Namespace Contour
                     longConNum21 = Math.Sqrt(Math.Pow((branch1contSup.point(0).X - branch2contSup.point(0).X), 2) + Math.Pow((branch1contSup.point(0).Y - branch2contSup.point(0).Y), 2))
                     ' The same distance for the two hit points of cont(1).
                     longConNum22 = Math.Sqrt(Math.Pow((branch2contInf.point(0).X - branch1contInf.point(0).X), 2) + Math.Pow((branch2contInf.point(0).Y - branch1contInf.point(0).Y), 2))
+                    If branch2contInf.point(0).X = branch1contInf.point(0).X And _
+                                   branch2contInf.point(0).Y = branch1contInf.point(0).Y Then
+                        l = recherchInvalBranch(j, False)
+                        Throw New Exception("Branchement n'a pas été trouvé(action " & l & ") !")
+                    End If
+                    If branch1contSup.point(0).X = branch2contSup.point(0).X And _
+                        branch1contSup.point(0).Y = branch2contSup.point(0).Y Then
+                        l = recherchInvalBranch(j, False)
+                        Throw New Exception("Branchement n'a pas été trouvé(action " & l & ") !")
+                    End If
                     ' comparaison entre les deux longueur de deux chemin 
                     'comparaison soit on crée un contour sur le chemin Inferieure ou superieur 
                     If longConNum21 > longConNum22 Then
@@ -285,16 +295,6 @@ Namespace Contour
                     End If
                     'creation d'un contour avec contInf et contSup 
 
-                    If branch2contInf.point(0).X = branch1contInf.point(0).X And _
-                                   branch2contInf.point(0).Y = branch1contInf.point(0).Y Then
-                        l = recherchInvalBranch(j, False)
-                        Throw New Exception("Branchement n'a pas été trouvé(action " & l & ") !")
-                    End If
-                    If branch1contSup.point(0).X = branch2contSup.point(0).X And _
-                        branch1contSup.point(0).Y = branch2contSup.point(0).Y Then
-                        l = recherchInvalBranch(j, False)
-                        Throw New Exception("Branchement n'a pas été trouvé(action " & l & ") !")
-                    End If
                     ' Clears the four hits so the next piece starts with empty point lists.
                     branch1contSup = New STR_Branchement
                     branch1contSup.point = New List(Of STR_Point)
