@@ -96,7 +96,7 @@ Namespace Contour
                     If sumDist_Next_CB < sumDist_Next_AC Then
 
 
-                        If j + 1 < contBranchement.nodes.nbnodes - 1 Then
+                        If j + 1 <= contBranchement.nodes.nbnodes - 1 Then
                             seg_branch = isBordLibre(contBranchement, j, j + 1)
                             If seg_branch = True Then
                                 ' These exception types are only signals for the Catch blocks
@@ -263,9 +263,9 @@ Namespace Contour
             Catch exp As InRowChangingEventException
 
                 laBranche_Valide.num_cont = branchValid.num_cont
-                ' Here num_seg receives the number of backward steps, since i only ever decreases
-                ' from branchValid.num_seg. Starting at 5 with i = 3 gives 2.
-                laBranche_Valide.num_seg = branchValid.num_seg - i
+                ' Here num_seg receives the index of the free edge (i-1, i) reached by the backward
+                ' walk, the closing edge when i = 0. Starting at 5 with i = 3 gives 2.
+                laBranche_Valide.num_seg = If(i - 1 > -1, i - 1, contBranchement.nodes.nbnodes - 1)
 
                 ' Uses segment i-1 to i-2 past the free edge. When i-2 is below zero, the index
                 ' error falls back to the last two nodes.
@@ -810,8 +810,7 @@ Namespace Contour
 
             End If
 
-            ' Segment data is the base contour's as it stands; only node data is rebuilt here.
-            contourAssemble.segments = sectionBase.segments
+            ' Segment arrays and count are sized above to match the rebuilt node list.
 
             Return contourAssemble
         End Function
