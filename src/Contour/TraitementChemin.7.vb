@@ -236,12 +236,14 @@ Partial Public Class TraitementChemin
 
             'le cote de base est modifié s'il contient les deux bordsd`int
             Num_SegArret_Base = 0
-            ' A negative dist_relBase leaves the start at 0. Example: with num_seg 4 the start is
-            ' numSegReel(False, 5, ...) for 1.2, 4 for 0.5 and 0 for -0.3.
+            ' A negative dist_relBase starts on the node before num_seg. Example: with num_seg 4 the start is
+            ' numSegReel(False, 5, ...) for 1.2, 4 for 0.5 and numSegReel(True, 3, ...) for -0.3.
             If branchArr.dist_relBase >= 1 Then
                 Num_SegArret_Base = numSegReel(False, branchArr.num_seg + 1, sectionBase.nodes.nbnodes)
             ElseIf branchArr.dist_relBase >= 0 And branchArr.dist_relBase < 1 Then
                 Num_SegArret_Base = branchArr.num_seg
+            Else
+                Num_SegArret_Base = numSegReel(True, branchArr.num_seg - 1, sectionBase.nodes.nbnodes)
             End If
 
             num_SegArret_Assembl = 0
