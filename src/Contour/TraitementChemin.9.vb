@@ -257,9 +257,8 @@ Partial Public Class TraitementChemin
 
 
                             End If
-                            ' Here betab is compared without rounding, so only an exact 1 sets
-                            ' accepte.
-                            If (isLibre = True And (dist_primaire = True And betab = 0 Or dist_primaire = False And betab = 1)) Then
+                            ' Here betab rounded to five places equal to 1 sets accepte.
+                            If (isLibre = True And (dist_primaire = True And Round(betab, 5) = 0 Or dist_primaire = False And Round(betab, 5) = 1)) Then
                                 accepte = True
                                 numseg_adroite = m
                             End If
@@ -963,6 +962,7 @@ Partial Public Class TraitementChemin
                                 numseg_debAjou = numseg_adroite
                                 numseg_fiAjou = numseg_adroite + 1
                                 branchementFinal = branchBord(sensnode, dist_primaire, exter, numseg_debAjou, numseg_fiAjou, numconttestmin, sectionBase_func.cont(numconttestmin), pcorig, pdorig, pcbase, pseg1, False)
+                                If (branchementFinal.valid = True) Then
                                 branchement.dist_relAjou = branchementFinal.dist_relAjou
                                 branchement.dist_relBase = branchementFinal.dist_relBase
                                 branchement.num_seg = branchementFinal.num_seg
@@ -976,6 +976,9 @@ Partial Public Class TraitementChemin
                                     End If
                                 End If
                                 Return branchement
+                                End If
+                                branchementFinal = New STR_Branchement
+                                branchementFinal.point = New List(Of STR_Point)
                             End If
 
                         End If
