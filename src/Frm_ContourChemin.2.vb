@@ -240,7 +240,7 @@ Partial Public Class Frm_ContourChemin
         ' no number, so the IsNumeric checks below are needed.
         newValue = TraiteReal(newValue)
         newvalueNum = Val(PFormat(newValue))
-        pointeur = CInt(Math.Round(newvalueNum))
+        If Math.Abs(newvalueNum) <= Integer.MaxValue Then pointeur = CInt(Math.Round(newvalueNum))
 
         ' Each label sits in the column to the left of its value: columns 2/3, 5/6 and 8/9.
         If Col = 3 Then
