@@ -344,7 +344,9 @@ Partial Public Class Frm_ContourChemin
             ' The kind of the second field depends on the row pointed to. Segment-like rows give a
             ' fraction along the segment (x/Lseg). Point-like rows give a direction angle in
             ' degrees. An arc gives an angle fraction.
-            Select Case Grid_ContourChemin.Item(1, indicepoint).Value
+            Dim actionpointee As Object = Nothing
+            If indicepoint >= 0 And indicepoint < Grid_ContourChemin.Rows.Count Then actionpointee = Grid_ContourChemin.Item(1, indicepoint).Value
+            Select Case actionpointee
                 Case Is = CheminAction(Enu_CheminAction.Segment_droit)
                     ' The value is reset to "0" only when the label actually changes. Re-entering
                     ' a pointer to a row of the same kind keeps the value the user typed.
