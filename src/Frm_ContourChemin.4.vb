@@ -459,6 +459,12 @@ Partial Public Class Frm_ContourChemin
             Draw_Drawing(graphic_section, sender.clientrectangle.width, sender.clientrectangle.height, _
                     MyParAff, ShiftX, ShiftY, Zoom, selection, drawtool)
 
+            pencontour.Dispose()
+            If penmoyen IsNot Nothing Then
+                penmoyen.Dispose()
+                penmoyen = Nothing
+            End If
+
             If oldCRed = 0 Or MyParAff.CRed = oldCRed Then Exit Do
 
             e.Graphics.Clear(sender.backcolor)
