@@ -51,6 +51,8 @@ Partial Public Class Frm_ContourChemin
             '-- Nouveau chemin : traitement
         Else
             cheminSave = chemin
+            ' Btn_OK relies on this flag; a reused path keeps the value found when it was built.
+            contourvalide = True
             traitement.Chemin = chemin
             chemin_contour = Nothing
             chemin_contour = traitement.creerContour()
@@ -77,6 +79,7 @@ Partial Public Class Frm_ContourChemin
                 ' removals are needed (i2 = 2), giving 5 - 1 = 4.
                 Dim action As Integer = chemin.nbactions - (i2 - 1)
                 chemin_contourSave = traitement.creerContour
+                contourvalide = False
                 MsgBox("Création du Contour impossible - Corrigez sa description." & _
                      ControlChars.Lf & ControlChars.Lf & _
                      "( L'action n° " & action & " n'est pas valide)")
@@ -208,8 +211,6 @@ Partial Public Class Frm_ContourChemin
 
         '.....Enable options
         Menu_AnnulerModifications.Enabled = True
-        ' Btn_OK relies on this flag; an early exit above leaves its previous value in place.
-        contourvalide = True
     End Sub
 
     '.....fonction utilisée pour déterminer si un chemin donné a été modifié par rapport à un autre 
@@ -564,8 +565,8 @@ Partial Public Class Frm_ContourChemin
         Lbl_Xcurpoint.Text = "0" : Lbl_Ycurpoint.Text = "0"
         epaisseurdefaut = CStr(Val(Txt_Epaisseur.Text))
         ' epaisseurdefaut holds the text of the numeric value, so an empty or non-numeric
-        ' thickness compares equal to 0 and the text is reset to 5.
-        If epaisseurdefaut = 0 Then Txt_Epaisseur.Text = "5"
+        ' thickness compares equal to 0 and the text and default are reset to 5.
+        If epaisseurdefaut = 0 Then Txt_Epaisseur.Text = "5" : epaisseurdefaut = 5
     End Sub
 
 #End Region
