@@ -672,7 +672,11 @@ Partial Public Class Frm_ContourChemin
     End Sub
 
     Private Sub AideToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AideToolStripMenuItem1.Click
-        System.Diagnostics.Process.Start("Manuel d'utilisation Contour Chemin.pdf")
+        Try
+            System.Diagnostics.Process.Start("Manuel d'utilisation Contour Chemin.pdf")
+        Catch ex As Exception
+            MessageBox.Show(ex.Message & vbCrLf & "Manuel d'utilisation Contour Chemin.pdf", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 #End Region
 

@@ -16,6 +16,10 @@ Public Class Frm_Help_Proprietes
     Private Sub Btn_Formules_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Formules.Click
         Dim CheminFileFormules As String
         CheminFileFormules = My.Application.Info.DirectoryPath & "\Formules.pdf"
-        System.Diagnostics.Process.Start(CheminFileFormules)
+        Try
+            System.Diagnostics.Process.Start(CheminFileFormules)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message & vbCrLf & CheminFileFormules, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
     End Sub
 End Class

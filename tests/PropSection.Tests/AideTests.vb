@@ -56,6 +56,13 @@ Public Class AideTests
                    VerifierAide(m.Button8, "Frm_Help_Informations")
                    VerifierAide(m.Btn_Help_Properties, "Frm_Help_Proprietes")
                    Assert.Same(m.Grp_Infos, m.Button8.Parent)
+                   ' Un PDF que le système n'ouvre pas (Mono) donne un message, pas une erreur.
+                   Dim aide = PropSection.My.MyProject.Forms.Frm_Help_Proprietes
+                   aide.Show()
+                   UI.Messages.Clear()
+                   aide.Btn_Formules.PerformClick()
+                   Assert.All(UI.Messages, Sub(x) Assert.EndsWith("Formules.pdf", x))
+                   aide.Close()
                End Sub)
         ' Formules.pdf est ouvert depuis le dossier du programme, le manuel par un chemin relatif
         ' (le dossier du programme quand on l'y lance).
