@@ -393,7 +393,7 @@ Partial Public Class Frm_Main
                 val = CDbl(txtReal)
                 ' Zero is accepted; only negative values trigger a new prompt.
                 If Not val < 0 Then
-                    Grid_Dimensions.EditingControl.Text = txtReal
+                    cell.DataGridView.EditingControl.Text = txtReal
                     ' The flag is true only when the cleaned text differs from the stored cell
                     ' value.
                     ValueHasChanged = Not (txtReal = txt)
