@@ -100,7 +100,7 @@ Partial Public Class Frm_Main
             Next
 
             For col = 1 To NbCols
-                .Columns(col).AutoFit()
+                .Columns(ColBeg + col - 1).AutoFit()
             Next col
             .Application.ScreenUpdating = True
         End With
@@ -119,12 +119,12 @@ Partial Public Class Frm_Main
     End Sub
 
     Private Sub Menu_Densité1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Densité1.Click
-        ' The other items take the clicked item's state before it is flipped. Clicking an
-        ' unchecked item therefore leaves it the only one checked.
-        Menu_Densité2.Checked = Menu_Densité1.Checked
-        Menu_Densité3.Checked = Menu_Densité1.Checked
-        Menu_Densité4.Checked = Menu_Densité1.Checked
-        Menu_Densité1.Checked = Not Menu_Densité1.Checked
+        ' The other items are unchecked and the clicked item is checked. Clicking any
+        ' item therefore leaves it the only one checked.
+        Menu_Densité2.Checked = False
+        Menu_Densité3.Checked = False
+        Menu_Densité4.Checked = False
+        Menu_Densité1.Checked = True
         ' LEVEL is set before the dimensions handler re-runs, so the new mesh uses the new
         ' density. That handler must work with Nothing for sender and e.
         LEVEL = 1
@@ -132,28 +132,28 @@ Partial Public Class Frm_Main
     End Sub
 
     Private Sub Menu_Densité2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Densité2.Click
-        Menu_Densité1.Checked = Menu_Densité2.Checked
-        Menu_Densité3.Checked = Menu_Densité2.Checked
-        Menu_Densité4.Checked = Menu_Densité2.Checked
-        Menu_Densité2.Checked = Not Menu_Densité2.Checked
+        Menu_Densité1.Checked = False
+        Menu_Densité3.Checked = False
+        Menu_Densité4.Checked = False
+        Menu_Densité2.Checked = True
         LEVEL = 2
         Btn_OKDimensions_Click(Nothing, Nothing)
     End Sub
 
     Private Sub Menu_Densité3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Densité3.Click
-        Menu_Densité1.Checked = Menu_Densité3.Checked
-        Menu_Densité2.Checked = Menu_Densité3.Checked
-        Menu_Densité4.Checked = Menu_Densité3.Checked
-        Menu_Densité3.Checked = Not Menu_Densité3.Checked
+        Menu_Densité1.Checked = False
+        Menu_Densité2.Checked = False
+        Menu_Densité4.Checked = False
+        Menu_Densité3.Checked = True
         LEVEL = 3
         Btn_OKDimensions_Click(Nothing, Nothing)
     End Sub
 
     Private Sub Menu_Densité4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Menu_Densité4.Click
-        Menu_Densité1.Checked = Menu_Densité4.Checked
-        Menu_Densité2.Checked = Menu_Densité4.Checked
-        Menu_Densité3.Checked = Menu_Densité4.Checked
-        Menu_Densité4.Checked = Not Menu_Densité4.Checked
+        Menu_Densité1.Checked = False
+        Menu_Densité2.Checked = False
+        Menu_Densité3.Checked = False
+        Menu_Densité4.Checked = True
         LEVEL = 4
         Btn_OKDimensions_Click(Nothing, Nothing)
     End Sub
@@ -355,7 +355,7 @@ MG:
 
     Private Function MaxVal(ByRef array() As Double) As Double
         Dim i As Integer
-        MaxVal = 0
+        MaxVal = If(array.Length > 1, array(1), 0)
         ' Index 0 is skipped. Arrays here are read from index 1.
         For i = 1 To array.Length - 1
             If array(i) > MaxVal Then
@@ -366,7 +366,7 @@ MG:
 
     Private Function MinVal(ByRef array() As Double) As Double
         Dim i As Integer
-        MinVal = 0
+        MinVal = If(array.Length > 1, array(1), 0)
         For i = 1 To array.Length - 1
             If array(i) < MinVal Then
                 MinVal = array(i)

@@ -127,12 +127,12 @@ Public Class FenetreTests
                    f.Lst_DataUnits.SelectedIndex = 0
                    Assert.Equal({"300", "mm"}, {CStr(f.Grid_Dimensions(1, 0).Value), CStr(f.Grid_Dimensions(2, 0).Value)})
                    Dim noeuds As New List(Of Integer)
-                   For Each m In {f.Menu_Densité1, f.Menu_Densité4, f.Menu_Densité2}
+                   For Each m In {f.Menu_Densité1, f.Menu_Densité4, f.Menu_Densité4, f.Menu_Densité2}
                        m.PerformClick()
                        noeuds.Add(f.contour.nodes.nbnodes)
                        Assert.Equal({m}, {f.Menu_Densité1, f.Menu_Densité2, f.Menu_Densité3, f.Menu_Densité4}.Where(Function(i) i.Checked))
                    Next
-                   Assert.True(noeuds(0) < noeuds(2) AndAlso noeuds(2) < noeuds(1), String.Join(" ", noeuds))
+                   Assert.True(noeuds(0) < noeuds(3) AndAlso noeuds(3) < noeuds(1) AndAlso noeuds(2) = noeuds(1), String.Join(" ", noeuds))
                    Assert.Equal(2, LEVEL)
                    Application.DoEvents()
                End Sub)
