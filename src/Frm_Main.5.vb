@@ -111,7 +111,9 @@ Partial Public Class Frm_Main
             ' A missing file shows a message and returns Nothing, not an empty contour.
             Return result
         End If
+        Dim NbSeg As Short
         FileOpen(nb, filename, OpenMode.Input)
+        Try
 
         unit = LineInput(nb)
         ' The first line is either a unit ("cm" or "mm") followed by the node-count line, or the
@@ -141,7 +143,6 @@ Partial Public Class Frm_Main
             Input(nb, y(i))
         Next
         line = LineInput(nb)
-        Dim NbSeg As Short
         NbSeg = Val(Mid(line, 1, InStr(line, " ")))
         ReDim segor(NbSeg)
         ReDim segex(NbSeg)
@@ -150,7 +151,9 @@ Partial Public Class Frm_Main
             Input(nb, segor(iseg))
             Input(nb, segex(iseg))
         Next
-        FileClose(nb)
+        Finally
+            FileClose(nb)
+        End Try
 
         Contour.unit = unit
         Contour.name = filenam
@@ -198,6 +201,7 @@ Partial Public Class Frm_Main
             Return result
         End If
         FileOpen(nb, filename, OpenMode.Input)
+        Try
 
         line = ""
         txt = ""
@@ -238,19 +242,21 @@ Partial Public Class Frm_Main
         While Mid(line, 1, 7) = "segment"
             NbSeg = NbSeg + 1
             ' Position 9 skips "segment" plus one separator. For example, "segment 3 4 " gives
-            ' start node 3 and end node 4. The end node also needs a trailing space, or Val reads
-            ' 0.
+            ' start node 3 and end node 4. The end node may also be the last token, with no
+            ' trailing space.
             line = Mid(line, 9)
             segor(NbSeg) = Val(Mid(line, 1, InStr(line, " ")))
             line = Mid(line, InStr(line, " ") + 1)
-            segex(NbSeg) = Val(Mid(line, 1, InStr(line, " ")))
+            segex(NbSeg) = Val(Mid(line & " ", 1, InStr(line & " ", " ")))
             Input(nb, line)
         End While
 
         ReDim Preserve segor(NbSeg)
         ReDim Preserve segex(NbSeg)
 
-        FileClose(nb)
+        Finally
+            FileClose(nb)
+        End Try
 
         Contour.name = filenam
         Contour.unit = "cm"
