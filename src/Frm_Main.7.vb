@@ -146,9 +146,9 @@ Partial Public Class Frm_Main
     If mesh.unit = "mm" Then unityfactor = 10 Else unityfactor = 1
     Lbl_InfoTri.Text = "Triangle n°" & tri
     Lbl_InfoTri.Text = Lbl_InfoTri.Text & vbLf & "Noeuds sommets et coordonnées dans le repère initial yiIzi (en cm) :"
-    Lbl_InfoTri.Text = Lbl_InfoTri.Text & vbLf & "  " & "Noeud " & n1 & " (" & Format(x1, "0.000") & " ; " & Format(y1, "0.000") & ")"
-    Lbl_InfoTri.Text = Lbl_InfoTri.Text & vbLf & "  " & "Noeud " & n2 & " (" & Format(x2, "0.000") & " ; " & Format(y2, "0.000") & ")"
-    Lbl_InfoTri.Text = Lbl_InfoTri.Text & vbLf & "  " & "Noeud " & n3 & " (" & Format(x3, "0.000") & " ; " & Format(y3, "0.000") & ")"
+    Lbl_InfoTri.Text = Lbl_InfoTri.Text & vbLf & "  " & "Noeud " & n1 & " (" & Format(x1 / unityfactor, "0.000") & " ; " & Format(y1 / unityfactor, "0.000") & ")"
+    Lbl_InfoTri.Text = Lbl_InfoTri.Text & vbLf & "  " & "Noeud " & n2 & " (" & Format(x2 / unityfactor, "0.000") & " ; " & Format(y2 / unityfactor, "0.000") & ")"
+    Lbl_InfoTri.Text = Lbl_InfoTri.Text & vbLf & "  " & "Noeud " & n3 & " (" & Format(x3 / unityfactor, "0.000") & " ; " & Format(y3 / unityfactor, "0.000") & ")"
     Lbl_InfoTri.Text = Lbl_InfoTri.Text & vbLf & "Aire = " & Format(aire / (unityfactor ^ 2), "0.0000") & " cm² ; "
     Lbl_InfoTri.Text = Lbl_InfoTri.Text & vbLf & "ω = " & Format(w / (unityfactor ^ 2), "0.0000") & " cm²"
     Lbl_InfoTri.Visible = True
