@@ -15,7 +15,7 @@ Public Class Frm_ParamProjet
             MyIdentity.Section = txt_SectionName.Text
             MyIdentity.Societe = Txt_SocietyName.Text
             MyIdentity.Utilisateur = Txt_UserName.Text
-            MyIdentity.FileName = My.Application.Info.DirectoryPath & "Frm_Main"
+            MyIdentity.FileName = System.IO.Path.Combine(My.Application.Info.DirectoryPath, "Frm_Main")
 
             Me.Close()
         End If
