@@ -34,9 +34,10 @@ Module Mod_Demarrage
                 Case "\PROP", "/PROP"
                     Dim propList As List(Of String)
                     ' A second argument is required. Without it, CommandLineArgs(1) throws.
-                    propName = My.Application.CommandLineArgs(1).Trim
+                    propName = IO.Path.GetFullPath(My.Application.CommandLineArgs(1).Trim)
                     propList = New List(Of String)
                     propList = lectureProp(propName)
+                    If propList.Count = 0 Then Exit Sub
                     For i As Integer = 0 To propList.Count - 1
                         ' The extension is the text after the last dot, compared without
                         ' regard to case.
@@ -67,6 +68,7 @@ Module Mod_Demarrage
                         curDir = notice.Substring(0, notice.LastIndexOf(IO.Path.DirectorySeparatorChar))
                         ChDir(curDir)
                         myProp = calculProp(myContour)
+                        If myContour.name = "Error" Then Exit Sub
                         createFicherResultat(myProp, myContour.name, myContour.unit)
                     Next
                 Case "\CONT", "/CONT"
@@ -92,6 +94,7 @@ Module Mod_Demarrage
             ' A contour that failed to load is not computed, and no report is written.
             If myContour.name = "Error" Then Exit Sub
             myProp = calculProp(myContour)
+            If myContour.name = "Error" Then Exit Sub
             createFicherResultat(myProp, myContour.name, myContour.unit)
         Else
             ' La DLL est lancée sans arguments
@@ -108,7 +111,7 @@ Module Mod_Demarrage
         ' For example, "D:\w\list.prop" with the line "a.cont" gives "D:\w\a.cont".
         Dim str() As String = fileName.Split(Chr(92), IO.Path.DirectorySeparatorChar)
         Dim curDir As String = fileName.Replace(str(str.GetUpperBound(0)), "")
-        Dim lecFic As IO.StreamReader
+        Dim lecFic As IO.StreamReader = Nothing
         Dim strLine As String = Nothing
         Try
             lecFic = New IO.StreamReader(fileName)
@@ -125,9 +128,12 @@ Module Mod_Demarrage
                 End If
             Loop
         Catch errio As Exception
-            ' The names read before the failure are still returned, so the caller works on a
-            ' partial list.
+            ' The names read before the failure are discarded, so the caller gets an empty
+            ' list.
             MsgBox("Problem in reading " & strLine & "!" & vbLf & "Execution is interrupted!")
+            propList.Clear()
+        Finally
+            If lecFic IsNot Nothing Then lecFic.Close()
         End Try
         Return propList
     End Function
@@ -139,8 +145,8 @@ Module Mod_Demarrage
         Dim i As Int32
         Dim nbnodes, nbsegments As Int32
         Dim sepDef As String
+        Dim lecFic As IO.StreamReader = Nothing
         Try
-            Dim lecFic As IO.StreamReader
             lecFic = New IO.StreamReader(fileName)
             strLine = lecFic.ReadLine
             ' The unit line is optional. When it is absent, the first line is the node count
@@ -198,7 +204,7 @@ Module Mod_Demarrage
                 contour.name = "Error"
                 Return contour
             End Try
-            ReDim contour.segments.onborder(nbnodes), contour.segments.endnode(nbnodes), contour.segments.startnode(nbnodes)
+            ReDim contour.segments.onborder(nbsegments), contour.segments.endnode(nbsegments), contour.segments.startnode(nbsegments)
             contour.segments.nbsegments = nbsegments
             ' Lecture onborder, start node, end node-----------------------------------------------
             contour.segments.onborder(0) = True
@@ -217,14 +223,16 @@ Module Mod_Demarrage
         Catch ex As Exception
             MsgBox("Error in reading " & fileName)
             contour.name = "Error"
+        Finally
+            If lecFic IsNot Nothing Then lecFic.Close()
         End Try
         Return contour
     End Function
     Private Function funcChemin(ByVal fileName As String) As STR_CHEMIN
         Dim chemin As New STR_CHEMIN
         Dim strLine As String = Nothing
+        Dim lecFic As IO.StreamReader = Nothing
         Try
-            Dim lecFic As IO.StreamReader
             lecFic = New IO.StreamReader(fileName)
             ' Lecture sectionmince-----------------------------------------------------------------
             strLine = lecFic.ReadLine
@@ -321,6 +329,8 @@ Module Mod_Demarrage
         Catch ex As Exception
             MsgBox("Error in reading " & fileName)
             chemin.erreur = 1
+        Finally
+            If lecFic IsNot Nothing Then lecFic.Close()
         End Try
 
         Return chemin
@@ -424,6 +434,7 @@ Module Mod_Demarrage
 
         If ret <> 0 Then
             MsgBox(scratchpad, , "Erreur dans le calcul des propriétés (DLL)")
+            contour.name = "Error"
         Else
             calculProp = section
         End If

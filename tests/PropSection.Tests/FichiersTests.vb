@@ -154,10 +154,13 @@ Public Class FichiersTests
         File.WriteAllText(Path.Combine(dossier, "mauvais.cont"), "cm" & vbLf & "quatre 0" & vbLf)
         File.WriteAllText(Path.Combine(dossier, "mauvais.chem"), "Vrai" & vbLf & "mm" & vbLf)
         File.WriteAllText(Path.Combine(dossier, "mauvais.prop"), "rectangle_cm.txt" & vbLf)
+        File.WriteAllText(Path.Combine(dossier, "plat.cont"), "cm" & vbLf & "3 0" & vbLf & "1 0 0" & vbLf & "2 5 0" & vbLf & "3 10 0" & vbLf & "3 0" & vbLf & "1 1 2" & vbLf & "2 2 3" & vbLf & "3 3 1" & vbLf)
+        File.WriteAllText(Path.Combine(dossier, "vide.prop"), "")
         Dim ligne = GetType(ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", BindingFlags.NonPublic Or BindingFlags.Instance)
         Dim dossierCourant = Environment.CurrentDirectory
         Dim cas = {({"/CONT", "mauvais.cont"}, "has a wrong format!"), ({"/CHEM", "mauvais.chem"}, "has a wrong format!"),
-                   ({"/PROP", "mauvais.prop"}, "is neither a "".chem"" nor a "".cont"" file!"), ({"/RES", "mauvais.cont"}, "Mot clé n'est pas reconnu")}
+                   ({"/PROP", "mauvais.prop"}, "is neither a "".chem"" nor a "".cont"" file!"), ({"/RES", "mauvais.cont"}, "Mot clé n'est pas reconnu"),
+                   ({"/CONT", "plat.cont"}, "Contour non valide : boucle d'aire nulle"), ({"/PROP", "vide.prop"}, "")}
         Try
             For Each c In cas
                 UI.Messages.Clear()
