@@ -245,7 +245,9 @@ Module Mod_Graphics
         If lRemplir Then
             On Error Resume Next
             ' The box is padded by 2 pixels on each side of the text width.
-            MyGr.FillRectangle(New SolidBrush(FillColor), -HAlign2 - 2, -VAlign2, TextSize.Width + 4, TextSize.Height)
+            Dim FillBrush As New SolidBrush(FillColor)
+            MyGr.FillRectangle(FillBrush, -HAlign2 - 2, -VAlign2, TextSize.Width + 4, TextSize.Height)
+            FillBrush.Dispose()
             On Error GoTo 0
         End If
         If lEntoure Then
@@ -255,7 +257,7 @@ Module Mod_Graphics
         On Error Resume Next
         ' Transforms are undone in reverse order so later drawing on the same Graphics is not
         ' shifted. On Error Resume Next stays in force until the end of the sub.
-        If Angle <> 0 Then MyGr.RotateTransform(-Angle)
+        If Math.Abs(Angle) > 0.01 Then MyGr.RotateTransform(-Angle)
         MyGr.TranslateTransform(-uo, -vo)
     End Sub
 
@@ -402,5 +404,7 @@ Module Mod_Graphics
         Else
             AddTexte(MyGr, MyBrush, fixrep.texto, fixrep.font, fixrep.origin.X, fixrep.origin.Y, fixrep.angle, ParAff, HorizontalAlignment.Right, VerticalAlignment.Top, False, False, Nothing, myfillcolor)
         End If
+        MyPen.Dispose()
+        MyBrush.Dispose()
     End Sub
 End Module
