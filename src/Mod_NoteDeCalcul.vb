@@ -348,6 +348,8 @@ Module Mod_NoteDeCalcul
         MyOrange.Dispose()
         MyGray.Dispose()
         MyBrushV.Dispose()
+        MyCourier.Dispose()
+        MyArialV.Dispose()
 
     End Sub
 
