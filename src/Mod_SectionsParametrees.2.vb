@@ -589,9 +589,9 @@ Partial Module Mod_SectionsParametrees
                     'calcul des cotes
                     'Cote hauteur
                     i = i + 1
-                    ' The height line is offset by rac from the top flange's right edge at x0 +
-                    ' b1.
-                    cotation.cotes(i).startpoint.X = x0 + b1 + rac
+                    ' The height line is offset by rac from whichever flange reaches further to
+                    ' the right: the top one at x0 + b1, the bottom one at x0 + (b1 + b2)/2.
+                    cotation.cotes(i).startpoint.X = x0 + Math.Max(b1, (b1 + b2) / 2) + rac
                     cotation.cotes(i).startpoint.Y = y0
                     cotation.cotes(i).endpoint.X = cotation.cotes(i).startpoint.X
                     cotation.cotes(i).endpoint.Y = cotation.cotes(i).startpoint.Y + h
