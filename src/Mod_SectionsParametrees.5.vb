@@ -29,7 +29,7 @@ Partial Module Mod_SectionsParametrees
         ' 2(p - re)tan(pi/n), and the rounded corners supply the rest. For example, n = 4, p = 10
         ' and re = 2 give 16, while re = 0 gives 20, a plain square.
         cadiag = 2 * (p - re) * Tan(Angle / 2)
-        If re = 0 Then
+        If re = 0 OrElse chainf = 0 Then
             clohinf = 2 * (p - t) * Tan(Angle / 2)
         Else
             ' With rounded corners the inner faces keep the outer straight length, and the inner
