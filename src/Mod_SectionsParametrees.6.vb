@@ -428,7 +428,7 @@ Partial Module Mod_SectionsParametrees
             'Cotation de p
             i = i + 1
             cotation.cotes(i).startpoint.X = x0 + tw + ri * (1 - Cos(PI / 2 - beta)) + RI1 / 2
-            cotation.cotes(i).startpoint.Y = d + r * Sin(PI / 2 - beta) + RI2 / 2
+            cotation.cotes(i).startpoint.Y = y0 + d + r * Sin(PI / 2 - beta) + RI2 / 2
             cotation.cotes(i).endpoint.X = cotation.cotes(i).startpoint.X
             cotation.cotes(i).endpoint.Y = cotation.cotes(i).startpoint.Y + 2 * tw
             If Param = 1 Then
@@ -467,7 +467,7 @@ Partial Module Mod_SectionsParametrees
             If ri > 0 Then
                 i = i + 1
                 cotation.cotes(i).startpoint.X = x0 + tw + ri - 0.707 * ri
-                cotation.cotes(i).startpoint.Y = rd - 0.707 * ri
+                cotation.cotes(i).startpoint.Y = y0 + rd - 0.707 * ri
                 cotation.cotes(i).endpoint.X = cotation.cotes(i).startpoint.X + 0.707 * ri
                 cotation.cotes(i).endpoint.Y = cotation.cotes(i).startpoint.Y + 0.707 * ri
                 If Param = 1 Then
