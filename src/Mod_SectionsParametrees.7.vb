@@ -87,6 +87,9 @@ Partial Module Mod_SectionsParametrees
             y = -(bs - b) / 2
             x = 0
             AddLineR(y, x, contour)
+            y = 0
+            x = delta
+            AddLineR(y, x, contour)
         End If
         y = 0
         x = tf
