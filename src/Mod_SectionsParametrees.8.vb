@@ -130,15 +130,15 @@ Partial Module Mod_SectionsParametrees
 
             If (res > 0) Then chemin2.codeaction(3) = "ARCL" : chemin2.param1(3) = res - t / 2 : chemin2.param2(3) = beta : chemin2.param3(3) = t Else chemin2.codeaction(3) = "ROTAT" : chemin2.param1(3) = beta : chemin2.param2(3) = 0 : chemin2.param3(3) = 0
 
-            chemin2.codeaction(4) = "SEGDR" : chemin2.param1(4) = c - res : chemin2.param2(4) = 0 : chemin2.param3(4) = t
+            chemin2.codeaction(4) = "SEGDR" : chemin2.param2(4) = 0 : chemin2.param3(4) = t : chemin2.param1(4) = c - res : If res = 0 Then chemin2.param1(4) = c - t / 2
 
             If res > 0 Then chemin2.codeaction(5) = "ARCL" : chemin2.param1(5) = res - t / 2 : chemin2.param2(5) = 90 : chemin2.param3(5) = t Else chemin2.codeaction(5) = "ROTAT" : chemin2.param1(5) = 90 : chemin2.param2(5) = 0 : chemin2.param3(5) = 0
 
-            chemin2.codeaction(6) = "SEGDR" : chemin2.param1(6) = b - res * 2 : chemin2.param2(6) = 0 : chemin2.param3(6) = t
+            chemin2.codeaction(6) = "SEGDR" : chemin2.param2(6) = 0 : chemin2.param3(6) = t : chemin2.param1(6) = b - res * 2 : If res = 0 Then chemin2.param1(6) = chemin2.param1(6) - t
 
             If res > 0 Then chemin2.codeaction(7) = "ARCL" : chemin2.param1(7) = res - t / 2 : chemin2.param2(7) = 90 : chemin2.param3(7) = t Else chemin2.codeaction(7) = "ROTAT" : chemin2.param1(7) = 90 : chemin2.param2(7) = 0 : chemin2.param3(7) = 0
 
-            chemin2.codeaction(8) = "SEGDR" : chemin2.param1(8) = a - res : chemin2.param2(8) = 0 : chemin2.param3(8) = t
+            chemin2.codeaction(8) = "SEGDR" : chemin2.param2(8) = 0 : chemin2.param3(8) = t : chemin2.param1(8) = a - res : If res = 0 Then chemin2.param1(8) = chemin2.param1(8) - t / 2
 
             beta2 = Math.Atan(f / e) / Math.PI * 180 'Angle que fait le segment e/f
 
@@ -161,15 +161,15 @@ Partial Module Mod_SectionsParametrees
 
             If (ria > 0) Then chemin2.codeaction(15) = "ARCL" : chemin2.param1(15) = ria + t / 2 : chemin2.param2(15) = beta2 : chemin2.param3(15) = t Else chemin2.codeaction(15) = "ROTAT" : chemin2.param1(15) = beta2 : chemin2.param2(15) = 0 : chemin2.param3(15) = 0
 
-            chemin2.codeaction(16) = "SEGDR" : chemin2.param1(16) = a - res : chemin2.param2(16) = 0 : chemin2.param3(16) = t
+            chemin2.codeaction(16) = "SEGDR" : chemin2.param2(16) = 0 : chemin2.param3(16) = t : chemin2.param1(16) = a - res : If res = 0 Then chemin2.param1(16) = chemin2.param1(16) - t / 2
 
             If res > 0 Then chemin2.codeaction(17) = "ARCL" : chemin2.param1(17) = res - t / 2 : chemin2.param2(17) = 90 : chemin2.param3(17) = t Else chemin2.codeaction(17) = "ROTAT" : chemin2.param1(17) = 90 : chemin2.param2(17) = 0 : chemin2.param3(17) = 0
 
-            chemin2.codeaction(18) = "SEGDR" : chemin2.param1(18) = b - res * 2 : chemin2.param2(18) = 0 : chemin2.param3(18) = t
+            chemin2.codeaction(18) = "SEGDR" : chemin2.param2(18) = 0 : chemin2.param3(18) = t : chemin2.param1(18) = b - res * 2 : If res = 0 Then chemin2.param1(18) = chemin2.param1(18) - t
 
             If res > 0 Then chemin2.codeaction(19) = "ARCL" : chemin2.param1(19) = res - t / 2 : chemin2.param2(19) = 90 : chemin2.param3(19) = t Else chemin2.codeaction(19) = "ROTAT" : chemin2.param1(19) = 90 : chemin2.param2(19) = 0 : chemin2.param3(19) = 0
 
-            chemin2.codeaction(20) = "SEGDR" : chemin2.param1(20) = c - res : chemin2.param2(20) = 0 : chemin2.param3(20) = t
+            chemin2.codeaction(20) = "SEGDR" : chemin2.param2(20) = 0 : chemin2.param3(20) = t : chemin2.param1(20) = c - res : If res = 0 Then chemin2.param1(20) = c - t / 2
 
             If res > 0 Then chemin2.codeaction(21) = "ARCL" : chemin2.param1(21) = res - t / 2 : chemin2.param2(21) = beta : chemin2.param3(21) = t Else chemin2.codeaction(21) = "ROTAT" : chemin2.param1(21) = beta : chemin2.param2(21) = 0 : chemin2.param3(21) = 0
 
@@ -400,7 +400,7 @@ Partial Module Mod_SectionsParametrees
                     ' beta/nbactions per chord. That is one step per 5 degrees and never fewer
                     ' than 5, so beta = 30 gives 6 and beta = 20 gives 5.
                     nbactions = CInt(Math.Max(5, Math.Abs(beta / 5)))
-                    cotation.nbcotes = cotation.nbcotes + nbactions
+                    cotation.nbcotes = cotation.nbcotes + nbactions - 1
                     ReDim Preserve cotation.cotes(cotation.nbcotes)
                     dec2 = d
                     thetac = beta / nbactions
