@@ -185,10 +185,10 @@ Partial Module Mod_SectionsParametrees
             distdimkf = dimax / COTATIONRAPSPACE
 
             ' Seven base dimensions: b1, h, b2, res, t, c1 and c2. Two more helper lines are added
-            ' when beta is not 0, and the angle arc segments are added later.
+            ' when c1 > 0 and 0 < beta < 180, and the angle arc segments are added later.
             cotation.nbcotes = 7
 
-            If beta <> 0 Then
+            If c1 > 0 And beta > 0 And beta < 180 Then
                 cotation.nbcotes += 2
             End If
 
@@ -237,7 +237,7 @@ Partial Module Mod_SectionsParametrees
             i += 1 'h
             ' Clears the b2 flange and the horizontal reach of the lip. That reach counts only for
             ' beta < 90; for example, c2=20 and beta=45 add 14.1, while beta >= 90 adds 0.
-            cotation.cotes(i).startpoint.X = x - t / 2 - res - b2 - Math.Max(c2 * Math.Sin(beta / 180 * PI) * Math.Sign(90 - beta), 0) - distdimkf
+            cotation.cotes(i).startpoint.X = x - t / 2 - res - b2 - Math.Max(c2 * Math.Cos(beta / 180 * PI), 0) - distdimkf
             cotation.cotes(i).startpoint.Y = y + h / 2
             cotation.cotes(i).endpoint.X = cotation.cotes(i).startpoint.X
             cotation.cotes(i).endpoint.Y = cotation.cotes(i).startpoint.Y - h
@@ -351,7 +351,7 @@ Partial Module Mod_SectionsParametrees
             cotation.cotes(i).textlocation = 2
             cotation.cotes(i).textorientation = 2
 
-            If beta <> 0 Then
+            If c1 > 0 And beta > 0 And beta < 180 Then
 
                 i += 1
 
