@@ -27,7 +27,7 @@ Module Mod_AccesFichiers
                 MyReader.Close()
             End Using
 
-        Catch error_Renamed As Exception
+        Catch ex As Exception
             MessageBox.Show("Erreur de lecture du fichier : " & FileName)
 
         Finally

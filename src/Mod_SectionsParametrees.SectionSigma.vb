@@ -9,7 +9,7 @@ Partial Module Mod_SectionsParametrees
 
         Dim hmax As Single
         Dim nbactions As Integer
-        Dim chemin_Renamed As STR_CHEMIN
+        Dim chemin As STR_CHEMIN
         Dim chemin2 As STR_CHEMIN
         Dim beta2, Tx1, Ty1 As Double
         Dim h2 As Double
@@ -44,75 +44,75 @@ Partial Module Mod_SectionsParametrees
             ' same angle. The turns total 360 degrees, four 90 degree bends with the plus and
             ' minus beta2 stiffener turns cancelling, so the closing lip runs parallel to the
             ' opening one.
-            chemin_Renamed.nbactions = 17 : ReDim chemin_Renamed.codeaction(17), chemin_Renamed.param1(17), chemin_Renamed.param2(17), chemin_Renamed.param3(17) : chemin_Renamed.sectionmince = True : chemin_Renamed.discretarc90 = 10
-            chemin_Renamed.unit = "mm" 'Nb points discretises
+            chemin.nbactions = 17 : ReDim chemin.codeaction(17), chemin.param1(17), chemin.param2(17), chemin.param3(17) : chemin.sectionmince = True : chemin.discretarc90 = 10
+            chemin.unit = "mm" 'Nb points discretises
 
 
             'specify action sequence
 
-            chemin_Renamed.codeaction(1) = "SEGDRREL" : chemin_Renamed.param1(1) = 0 : chemin_Renamed.param2(1) = c - res : If res = 0 Then chemin_Renamed.param2(1) = c - t / 2
+            chemin.codeaction(1) = "SEGDRREL" : chemin.param1(1) = 0 : chemin.param2(1) = c - res : If res = 0 Then chemin.param2(1) = c - t / 2
 
-            chemin_Renamed.param3(1) = t
+            chemin.param3(1) = t
             ' Corner arcs get radius res - t/2 while the stiffener bends get ria + t/2, so res =
             ' 3, ria = 2, t = 2 give 2 and 3.
-            If res > 0 Then chemin_Renamed.codeaction(2) = "ARCL" : chemin_Renamed.param1(2) = res - t / 2 : chemin_Renamed.param2(2) = 90 : chemin_Renamed.param3(2) = t Else chemin_Renamed.codeaction(2) = "ROTAT" : chemin_Renamed.param1(2) = 90 : chemin_Renamed.param2(2) = 0 : chemin_Renamed.param3(2) = 0
+            If res > 0 Then chemin.codeaction(2) = "ARCL" : chemin.param1(2) = res - t / 2 : chemin.param2(2) = 90 : chemin.param3(2) = t Else chemin.codeaction(2) = "ROTAT" : chemin.param1(2) = 90 : chemin.param2(2) = 0 : chemin.param3(2) = 0
             ' Straight flange between the corners is b - 2*res when bent (b = 60, res = 3 gives
             ' 54). When sharp it is b - t (t = 2 gives 58), half the thickness off each end.
-            chemin_Renamed.codeaction(3) = "SEGDR" : chemin_Renamed.param1(3) = b - res * 2 : If res = 0 Then chemin_Renamed.param1(3) = chemin_Renamed.param1(3) - t
+            chemin.codeaction(3) = "SEGDR" : chemin.param1(3) = b - res * 2 : If res = 0 Then chemin.param1(3) = chemin.param1(3) - t
 
-            chemin_Renamed.param2(3) = 0 : chemin_Renamed.param3(3) = t
+            chemin.param2(3) = 0 : chemin.param3(3) = t
 
-            If res > 0 Then chemin_Renamed.codeaction(4) = "ARCL" : chemin_Renamed.param1(4) = res - t / 2 : chemin_Renamed.param2(4) = 90 : chemin_Renamed.param3(4) = t Else chemin_Renamed.codeaction(4) = "ROTAT" : chemin_Renamed.param1(4) = 90 : chemin_Renamed.param2(4) = 0 : chemin_Renamed.param3(4) = 0
+            If res > 0 Then chemin.codeaction(4) = "ARCL" : chemin.param1(4) = res - t / 2 : chemin.param2(4) = 90 : chemin.param3(4) = t Else chemin.codeaction(4) = "ROTAT" : chemin.param1(4) = 90 : chemin.param2(4) = 0 : chemin.param3(4) = 0
 
-            chemin_Renamed.codeaction(5) = "SEGDR" : chemin_Renamed.param1(5) = a - res : If res = 0 Then chemin_Renamed.param1(5) = chemin_Renamed.param1(5) - t / 2
+            chemin.codeaction(5) = "SEGDR" : chemin.param1(5) = a - res : If res = 0 Then chemin.param1(5) = chemin.param1(5) - t / 2
 
-            chemin_Renamed.param2(5) = 0 : chemin_Renamed.param3(5) = t
+            chemin.param2(5) = 0 : chemin.param3(5) = t
 
             ' Angle between the inclined stiffener leg and the web in degrees, from the leg's run
             ' f across and drop e down: f = 5, e = 10 gives 26.57. With e = 0 and f > 0 the
             ' quotient is infinite and the angle is 90.
             beta2 = Math.Atan(f / e) / Math.PI * 180 'Angle que fait le segment e/f
 
-            If (ria > 0) Then chemin_Renamed.codeaction(6) = "ARCL" : chemin_Renamed.param1(6) = ria + t / 2 : chemin_Renamed.param2(6) = beta2 : chemin_Renamed.param3(6) = t Else chemin_Renamed.codeaction(6) = "ROTAT" : chemin_Renamed.param1(6) = beta2 : chemin_Renamed.param2(6) = 0 : chemin_Renamed.param3(6) = 0
+            If (ria > 0) Then chemin.codeaction(6) = "ARCL" : chemin.param1(6) = ria + t / 2 : chemin.param2(6) = beta2 : chemin.param3(6) = t Else chemin.codeaction(6) = "ROTAT" : chemin.param1(6) = beta2 : chemin.param2(6) = 0 : chemin.param3(6) = 0
 
             ' Here param1 and param2 are the x and y offsets: f across and e down. Action 11 takes
             ' the f back.
-            chemin_Renamed.codeaction(7) = "SEGDRREL" : chemin_Renamed.param1(7) = f : chemin_Renamed.param2(7) = -e : chemin_Renamed.param3(7) = t
+            chemin.codeaction(7) = "SEGDRREL" : chemin.param1(7) = f : chemin.param2(7) = -e : chemin.param3(7) = t
 
-            If (ria > 0) Then chemin_Renamed.codeaction(8) = "ARCL" : chemin_Renamed.param1(8) = ria + t / 2 : chemin_Renamed.param2(8) = -beta2 : chemin_Renamed.param3(8) = t Else chemin_Renamed.codeaction(8) = "ROTAT" : chemin_Renamed.param1(8) = -beta2 : chemin_Renamed.param2(8) = 0 : chemin_Renamed.param3(8) = 0
+            If (ria > 0) Then chemin.codeaction(8) = "ARCL" : chemin.param1(8) = ria + t / 2 : chemin.param2(8) = -beta2 : chemin.param3(8) = t Else chemin.codeaction(8) = "ROTAT" : chemin.param1(8) = -beta2 : chemin.param2(8) = 0 : chemin.param3(8) = 0
 
             ' The straight web between the two stiffener legs is h minus both a lengths, both e
             ' drops and the rise of the four stiffener bends, each (ria + t/2)*sin(beta2).
             ' Example: h = 200, a = 50, e = 10, f = 5, ria = 2, t = 2 gives 80 - 4*3*0.447 = 74.6.
             If Not (ria = 0) Then val1 = h - 2 * a - 2 * e - 4 * (ria + t / 2) * Math.Sin(beta2 / 180 * Math.PI) Else val1 = h - 2 * a - 2 * e
 
-            chemin_Renamed.codeaction(9) = "SEGDRREL" : chemin_Renamed.param1(9) = 0 : chemin_Renamed.param2(9) = -val1 : chemin_Renamed.param3(9) = t
+            chemin.codeaction(9) = "SEGDRREL" : chemin.param1(9) = 0 : chemin.param2(9) = -val1 : chemin.param3(9) = t
 
-            If (ria > 0) Then chemin_Renamed.codeaction(10) = "ARCL" : chemin_Renamed.param1(10) = ria + t / 2 : chemin_Renamed.param2(10) = -beta2 : chemin_Renamed.param3(10) = t Else chemin_Renamed.codeaction(10) = "ROTAT" : chemin_Renamed.param1(10) = -beta2 : chemin_Renamed.param2(10) = 0 : chemin_Renamed.param3(10) = 0
+            If (ria > 0) Then chemin.codeaction(10) = "ARCL" : chemin.param1(10) = ria + t / 2 : chemin.param2(10) = -beta2 : chemin.param3(10) = t Else chemin.codeaction(10) = "ROTAT" : chemin.param1(10) = -beta2 : chemin.param2(10) = 0 : chemin.param3(10) = 0
 
-            chemin_Renamed.codeaction(11) = "SEGDRREL" : chemin_Renamed.param1(11) = -f : chemin_Renamed.param2(11) = -e : chemin_Renamed.param3(11) = t
+            chemin.codeaction(11) = "SEGDRREL" : chemin.param1(11) = -f : chemin.param2(11) = -e : chemin.param3(11) = t
 
-            If (ria > 0) Then chemin_Renamed.codeaction(12) = "ARCL" : chemin_Renamed.param1(12) = ria + t / 2 : chemin_Renamed.param2(12) = beta2 : chemin_Renamed.param3(12) = t Else chemin_Renamed.codeaction(12) = "ROTAT" : chemin_Renamed.param1(12) = beta2 : chemin_Renamed.param2(12) = 0 : chemin_Renamed.param3(12) = 0
+            If (ria > 0) Then chemin.codeaction(12) = "ARCL" : chemin.param1(12) = ria + t / 2 : chemin.param2(12) = beta2 : chemin.param3(12) = t Else chemin.codeaction(12) = "ROTAT" : chemin.param1(12) = beta2 : chemin.param2(12) = 0 : chemin.param3(12) = 0
 
-            chemin_Renamed.codeaction(13) = "SEGDRREL" : chemin_Renamed.param1(13) = 0 : chemin_Renamed.param2(13) = -(a - res) : If res = 0 Then chemin_Renamed.param2(13) = chemin_Renamed.param2(13) + t / 2
+            chemin.codeaction(13) = "SEGDRREL" : chemin.param1(13) = 0 : chemin.param2(13) = -(a - res) : If res = 0 Then chemin.param2(13) = chemin.param2(13) + t / 2
 
-            chemin_Renamed.param3(13) = t
+            chemin.param3(13) = t
 
-            If res > 0 Then chemin_Renamed.codeaction(14) = "ARCL" : chemin_Renamed.param1(14) = res - t / 2 : chemin_Renamed.param2(14) = 90 : chemin_Renamed.param3(14) = t Else chemin_Renamed.codeaction(14) = "ROTAT" : chemin_Renamed.param1(14) = 90 : chemin_Renamed.param2(14) = 0 : chemin_Renamed.param3(14) = 0
+            If res > 0 Then chemin.codeaction(14) = "ARCL" : chemin.param1(14) = res - t / 2 : chemin.param2(14) = 90 : chemin.param3(14) = t Else chemin.codeaction(14) = "ROTAT" : chemin.param1(14) = 90 : chemin.param2(14) = 0 : chemin.param3(14) = 0
 
-            chemin_Renamed.codeaction(15) = "SEGDRREL" : chemin_Renamed.param1(15) = b - res * 2 : If res = 0 Then chemin_Renamed.param1(15) = chemin_Renamed.param1(15) - t
+            chemin.codeaction(15) = "SEGDRREL" : chemin.param1(15) = b - res * 2 : If res = 0 Then chemin.param1(15) = chemin.param1(15) - t
 
-            chemin_Renamed.param2(15) = 0 : chemin_Renamed.param3(15) = t
+            chemin.param2(15) = 0 : chemin.param3(15) = t
 
-            If res > 0 Then chemin_Renamed.codeaction(16) = "ARCL" : chemin_Renamed.param1(16) = res - t / 2 : chemin_Renamed.param2(16) = 90 : chemin_Renamed.param3(16) = t Else chemin_Renamed.codeaction(16) = "ROTAT" : chemin_Renamed.param1(16) = 90 : chemin_Renamed.param2(16) = 0 : chemin_Renamed.param3(16) = 0
+            If res > 0 Then chemin.codeaction(16) = "ARCL" : chemin.param1(16) = res - t / 2 : chemin.param2(16) = 90 : chemin.param3(16) = t Else chemin.codeaction(16) = "ROTAT" : chemin.param1(16) = 90 : chemin.param2(16) = 0 : chemin.param3(16) = 0
 
-            chemin_Renamed.codeaction(17) = "SEGDRREL" : chemin_Renamed.param1(17) = 0 : chemin_Renamed.param2(17) = c - res : If res = 0 Then chemin_Renamed.param2(17) = c - t / 2
+            chemin.codeaction(17) = "SEGDRREL" : chemin.param1(17) = 0 : chemin.param2(17) = c - res : If res = 0 Then chemin.param2(17) = c - t / 2
 
-            chemin_Renamed.param3(17) = t
+            chemin.param3(17) = t
 
             ' The returned contour replaces the one reset above, and its node and segment counts
             ' drive the trimming at the end.
-            contour = Mod_Demarrage.funcCreationContour(chemin_Renamed)
+            contour = Mod_Demarrage.funcCreationContour(chemin)
         Else
 
 
