@@ -282,7 +282,7 @@ Partial Public Class TraitementChemin
                     cumulDecalRotat = 0
                     anglOrigin = 0
                 ElseIf Chemin.codeaction(i) = "SEGDRVPT" Then  ' traitement du mot clé SEGDR
-                    pointFinSeg = pointDepSegment(pointDepSeg, nbreSeg + 1, If(sectfermee, nbreSect + 1, nbreSect), section)
+                    pointFinSeg = pointDepSegment(pointDepSeg, nbreSeg + 1, nbreSect, section)
                     pointDep.X = CDbl(Chemin.param1(i))
                     pointDep.Y = CDbl(Chemin.param2(i))
                     ' Same pointer-only handling, here when the target is the current end point.
