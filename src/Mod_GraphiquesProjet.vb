@@ -709,11 +709,11 @@ Module Mod_GraphiquesProjet
             ' orientation du texte
             Select Case cotation.cotes(i).textorientation
                 Case 0 ' parallèle à la cote
-                    alphatextcote = 0
+                    alphatextcote = alphaflechecote * 180 / Math.PI
                 Case 1 ' perpendiculaire à la cote
                     alphatextcote = 90
                 Case Else ' horizontal
-                    alphatextcote = alphaflechecote * 180 / Math.PI
+                    alphatextcote = 0
             End Select
 
 
@@ -764,7 +764,7 @@ Module Mod_GraphiquesProjet
             mydrawinglayer.texts(numi).hidden = False
             mydrawinglayer.texts(numi).removed = False
 
-            Color_Red.Color = cotation.cotes(i).textcolor
+            Color_Red = New SolidBrush(cotation.cotes(i).textcolor)
             mydrawinglayer.texts(numi).textbrush = Color_Red
 
         Next
@@ -839,6 +839,8 @@ Module Mod_GraphiquesProjet
                     Exit Sub
                 End If
             Next
+            ' A last chain that never returns to its first node ends the conversion the same way.
+            If curNode > contour.segments.nbsegments Then Exit Sub
 
             ' Ajout d'un polygone
 
@@ -1012,13 +1014,11 @@ Module Mod_GraphiquesProjet
             End If
         Next
 
-        ' The layer's polygon list is resized to the triangle count plus one, whatever its
-        ' previous size. Index 1 is kept, triangles go from index 2, and earlier polygons past
-        ' index 1 are overwritten or dropped.
-        ReDim Preserve mydrawinglayer.polygons(NewPolygon.GetUpperBound(0) + 1)
+        ' The triangles are appended after the polygons already in the layer.
+        ReDim Preserve mydrawinglayer.polygons(curvalue + NewPolygon.GetUpperBound(0))
         ' remise en place des polygons
-        For i = 2 To NewPolygon.GetUpperBound(0) + 1
-            mydrawinglayer.polygons(i) = NewPolygon(i - 1)
+        For i = 1 To NewPolygon.GetUpperBound(0)
+            mydrawinglayer.polygons(curvalue + i) = NewPolygon(i)
         Next
     End Sub
 

@@ -224,6 +224,9 @@ Public Class FenetreTests
                    Assert.Equal(plein, largeur(), 6)
                    ' The small picture painting last must leave the plot's scale to the click.
                    f.Img_Plot.Refresh()
+                   ' Height along a vertical cote written horizontally, radius along its leader.
+                   Dim textes As STR_TEXT() = Champ(f, "mydrawing").layers(1).texts
+                   Assert.Equal({0.0, -45.0}, {"300", "15"}.Select(Function(x) Math.Round(textes.First(Function(tx) tx.text = x).angle, 6)))
                    Dim p = Champ(f, "MyParAff"), m = f.mesh, t = 100
                    f.Img_ParamSection.Refresh()
                    Dim cx = (m.nodes.x(m.triangles.vertices(t, 1)) + m.nodes.x(m.triangles.vertices(t, 2)) + m.nodes.x(m.triangles.vertices(t, 3))) / 3
@@ -244,6 +247,19 @@ Public Class FenetreTests
                    Dim a = Champ(f, "axesandpoints")
                    Assert.Equal(-1, CInt(a.drawPointsExtremes))
                    Assert.Equal((m.nodes.x(m.triangles.vertices(tmax, 1)) + m.nodes.x(m.triangles.vertices(tmax, 2)) + m.nodes.x(m.triangles.vertices(tmax, 3))) / 3, CDbl(a.yPointExtreme), 6)
+                   ' A tube: its hole stays drawn when a triangle is coloured.
+                   Cliquer(f, 4)
+                   f.Btn_CalculateProperties.PerformClick()
+                   f.Img_Plot.Refresh()
+                   p = Champ(f, "MyParAff") : m = f.mesh : t = 1
+                   cx = (m.nodes.x(m.triangles.vertices(t, 1)) + m.nodes.x(m.triangles.vertices(t, 2)) + m.nodes.x(m.triangles.vertices(t, 3))) / 3
+                   cy = (m.nodes.y(m.triangles.vertices(t, 1)) + m.nodes.y(m.triangles.vertices(t, 2)) + m.nodes.y(m.triangles.vertices(t, 3))) / 3
+                   Souris(f, "MouseClick", MouseButtons.Left, CInt(xEcran(p, cx)), CInt(yEcran(p, cy)))
+                   Assert.StartsWith("Triangle n°1" & vbLf, f.Lbl_InfoTri.Text)
+                   f.Img_Plot.Refresh()
+                   Dim polygones As STR_POLYGON() = Champ(f, "mydrawing").layers(1).polygons
+                   Assert.Equal({2, 1}, {polygones.Count(Function(q) q.bordered AndAlso Not q.filled), polygones.Count(Function(q) q.filled)})
+                   Cliquer(f, STARTINDEXSECTION)
                    Application.DoEvents()
                End Sub)
     End Sub

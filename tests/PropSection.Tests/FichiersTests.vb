@@ -120,8 +120,19 @@ Public Class FichiersTests
             Assert.EndsWith(" - copie", UI.Run(Function() f.Text))
             Assert.Equal(noeuds, UI.Run(Function() f.contour.nodes.x.Concat(f.contour.nodes.y).ToArray()))
             Egales(avant, Calculer(f))
+            ' Un contour dont la chaîne ne revient pas à son départ se dessine sans boucler (fenêtre
+            ' cachée : le dessin est fait ici, hors de la boucle de l'interface).
+            Dim ouvert = Path.Combine(dossier, "ouvert.cont")
+            File.WriteAllLines(ouvert, File.ReadAllLines(copie).Take(6).Concat({"3 0", "1 1 2", "2 2 3", "3 3 4"}))
+            UI.Run(Sub() f.Hide())
+            Ouvrir(f, ouvert)
+            Dim c = UI.Run(Function() f.contour), calque As STR_LAYER
+            Assert.Equal(3, c.segments.nbsegments)
+            Initialize_DrawingLayer(calque)
+            Assert.True(Threading.Tasks.Task.Run(Sub() Convert_Contour_Polygons(Nothing, c, calque)).Wait(30000))
         Finally
             Revenir(f)
+            UI.Run(Sub() f.Show())
         End Try
     End Sub
 
