@@ -11,7 +11,7 @@ Friend Class Mailleur
 
     ''' <summary>Angle minimal visé (degrés).</summary>
     Private Const AngleMin As Double = 20.0
-    ''' <summary>Nombre maximal de sommets (le nombre de triangles doit rester inférieur à 32767).</summary>
+    ''' <summary>Nombre maximal de sommets (soit au plus 32 000 triangles environ).</summary>
     Private Const NbSommetsMax As Integer = 16000
     ''' <summary>Rapport aire visée / (aire / nombre de triangles demandé), étalonné pour obtenir à peu près le nombre demandé.</summary>
     Private Const FacteurAire As Double = 1.6

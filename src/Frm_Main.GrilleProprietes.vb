@@ -413,10 +413,8 @@ Partial Public Class Frm_Main
         'Bascule sur l'état activé du menu Impression fichier
         Me.Menu_PrintResults.Enabled = True
 
-        ' CShort throws an OverflowException if the mesh has more than 32,767 triangles or nodes,
-        ' so this step fails after the grid is already filled.
-        NDC_nbtriangles = CShort(mesh.triangles.nbtriangles)
-        NDC_nbnoeuds = CShort(mesh.nodes.nbnodes)
+        NDC_nbtriangles = CInt(mesh.triangles.nbtriangles)
+        NDC_nbnoeuds = CInt(mesh.nodes.nbnodes)
         NDC_CPU = milliseconds
         NDC_dataunit = Lst_DataUnits.Text
 

@@ -143,11 +143,8 @@ Partial Public Class Frm_Main
     '-----------------------Variables "MODE EXPERT"--------------------------'
 
     'Type d'élément
-    Public NDC_nbtriangles As Short = 0
-    ''' <summary>
-    ''' Short limits these counts to 32767, so larger meshes cannot be held here.
-    ''' </summary>
-    Public NDC_nbnoeuds As Short = 0
+    Public NDC_nbtriangles As Integer = 0
+    Public NDC_nbnoeuds As Integer = 0
     Public NDC_dataunit As String
     Public NDC_CPU As Integer
     Public NDC_Mesh As STR_MESH = Nothing
