@@ -39,10 +39,11 @@ Partial Public Class TraitementChemin
             If isBordLibre(aInverser, _
                            numSegReel(True, i, aInverser.nodes.nbnodes), _
                            numSegReel(True, i - 1, aInverser.nodes.nbnodes)) Then
-                ' numPA and numPB are indices into ensemblePts, which is in reversed order,
-                ' pointing at the point just added and the next one.
-                nouveauBord.numPA = ensemblePts.Count - 1
-                nouveauBord.numPB = ensemblePts.Count
+                ' numPA and numPB point at the point just added and the next one, in the new
+                ' node order: ensemblePts' index, moved one on for a closed section (its node 0
+                ' stays first) and wrapped past the last node.
+                nouveauBord.numPA = (ensemblePts.Count - 1 + If(sect_ferm, 1, 0)) Mod aInverser.nodes.nbnodes
+                nouveauBord.numPB = (ensemblePts.Count + If(sect_ferm, 1, 0)) Mod aInverser.nodes.nbnodes
                 ensembleBord.Add(nouveauBord)
             End If
         Next i
