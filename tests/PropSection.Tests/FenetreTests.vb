@@ -36,6 +36,11 @@ Public Class FenetreTests
         End With
     End Sub
 
+    ''' <summary>Mean of one coordinate (m.nodes.x or m.nodes.y) over the corners of triangle t.</summary>
+    Private Shared Function Centre(m As STR_MESH, coord As Double(), t As Integer) As Double
+        Return (coord(m.triangles.vertices(t, 1)) + coord(m.triangles.vertices(t, 2)) + coord(m.triangles.vertices(t, 3))) / 3
+    End Function
+
     Private Shared Function Ligne(f As Frm_Main, notation As String) As Integer
         For i = 0 To f.Grid_Properties.Rows.Count - 1
             If Split(CStr(f.Grid_Properties(f.Col_PropName.Index, i).Value))(0) = notation Then Return i
@@ -229,9 +234,7 @@ Public Class FenetreTests
                    Assert.Equal({0.0, -45.0}, {"300", "15"}.Select(Function(x) Math.Round(textes.First(Function(tx) tx.text = x).angle, 6)))
                    Dim p = Champ(f, "MyParAff"), m = f.mesh, t = 100
                    f.Img_ParamSection.Refresh()
-                   Dim cx = (m.nodes.x(m.triangles.vertices(t, 1)) + m.nodes.x(m.triangles.vertices(t, 2)) + m.nodes.x(m.triangles.vertices(t, 3))) / 3
-                   Dim cy = (m.nodes.y(m.triangles.vertices(t, 1)) + m.nodes.y(m.triangles.vertices(t, 2)) + m.nodes.y(m.triangles.vertices(t, 3))) / 3
-                   Dim px = CInt(xEcran(p, cx)), py = CInt(yEcran(p, cy))
+                   Dim px = CInt(xEcran(p, Centre(m, m.nodes.x, t))), py = CInt(yEcran(p, Centre(m, m.nodes.y, t)))
                    Souris(f, "MouseClick", MouseButtons.Left, px, py)
                    Assert.True(f.Lbl_InfoTri.Visible)
                    Assert.StartsWith("Triangle n°100" & vbLf, f.Lbl_InfoTri.Text)
@@ -246,15 +249,13 @@ Public Class FenetreTests
                    f.Grid_Properties.CurrentCell = f.Grid_Properties(f.Col_PropVal.Index, Ligne(f, "nωmax"))
                    Dim a = Champ(f, "axesandpoints")
                    Assert.Equal(-1, CInt(a.drawPointsExtremes))
-                   Assert.Equal((m.nodes.x(m.triangles.vertices(tmax, 1)) + m.nodes.x(m.triangles.vertices(tmax, 2)) + m.nodes.x(m.triangles.vertices(tmax, 3))) / 3, CDbl(a.yPointExtreme), 6)
+                   Assert.Equal(Centre(m, m.nodes.x, tmax), CDbl(a.yPointExtreme), 6)
                    ' A tube: its hole stays drawn when a triangle is coloured.
                    Cliquer(f, 4)
                    f.Btn_CalculateProperties.PerformClick()
                    f.Img_Plot.Refresh()
-                   p = Champ(f, "MyParAff") : m = f.mesh : t = 1
-                   cx = (m.nodes.x(m.triangles.vertices(t, 1)) + m.nodes.x(m.triangles.vertices(t, 2)) + m.nodes.x(m.triangles.vertices(t, 3))) / 3
-                   cy = (m.nodes.y(m.triangles.vertices(t, 1)) + m.nodes.y(m.triangles.vertices(t, 2)) + m.nodes.y(m.triangles.vertices(t, 3))) / 3
-                   Souris(f, "MouseClick", MouseButtons.Left, CInt(xEcran(p, cx)), CInt(yEcran(p, cy)))
+                   p = Champ(f, "MyParAff") : m = f.mesh
+                   Souris(f, "MouseClick", MouseButtons.Left, CInt(xEcran(p, Centre(m, m.nodes.x, 1))), CInt(yEcran(p, Centre(m, m.nodes.y, 1))))
                    Assert.StartsWith("Triangle n°1" & vbLf, f.Lbl_InfoTri.Text)
                    f.Img_Plot.Refresh()
                    Dim polygones As STR_POLYGON() = Champ(f, "mydrawing").layers(1).polygons
